@@ -1,0 +1,6 @@
+''' <summary>
+''' Empty type. LinkNode.HotKey holds it and defaults to Nothing.
+''' </summary>
+Public Class KeyCombination
+
+End Class
