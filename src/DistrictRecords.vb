@@ -21,7 +21,7 @@ Public Class DistrictRecords
         End Set
     End Property
 
-    Default Public ReadOnly Property DisplayDistrict(ByVal District As String) As String
+    Default Public ReadOnly Property Item(ByVal District As String) As String
         Get
             ' A non-numeric district throws here, because this path has no Try. Both "7" and "07"
             ' become "07".

@@ -164,7 +164,7 @@ Public NotInheritable Class GlobalServerCalls
                         Dim resultLen As Integer = records.Length
                         ' List replies carry the 7-character key prefix, so they are split by SIZE
                         ' rather than DLLRECSIZE.
-                        Dim split() As String = modGlobal.SplitRecords(records, GLDSYSDistrict.SIZE)
+                        Dim split() As String = EntryPoint.SplitRecords(records, GLDSYSDistrict.SIZE)
                         _GetGLDSYSDistrictsDictionaryResult = New Dictionary(Of String, GLDSYSDistrict)
                         Dim I As Integer
                         For I = 0 To split.Length - 1
@@ -254,7 +254,7 @@ Public NotInheritable Class GlobalServerCalls
                         Dim resultLen As Integer = records.Length
                         ' Single-record replies have no 7-character prefix, so they are split by
                         ' DLLRECSIZE. Only the first slice is used.
-                        Dim split() As String = modGlobal.SplitRecords(records, GLDSYSDistrict.DLLRECSIZE)
+                        Dim split() As String = EntryPoint.SplitRecords(records, GLDSYSDistrict.DLLRECSIZE)
 
                         With _GetGLDSYSDistrictResult
 

@@ -161,7 +161,7 @@ Public Class PUUPDT
         'Reset the UI
         EntryPoint._mainForm.DisplayStatus("Error " & errnum.ToString & " returned from server: " & errdesc)
     End Sub
-    Protected Friend Sub Update(ByRef UpdateSocket As QSSNETBase.TELTANORSocketProxy, ByVal nde As M_FIELD_DEF)
+    Protected Friend Sub Update(ByRef UpdateSocket As TELTANORSocketProxy, ByVal nde As M_FIELD_DEF)
         Dim size As Integer = M_FIELD_DEF.GetSize(EntryPoint._MySocketProxy.ServerDataType)
         'Watch for timeouts
         AddHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf UpdateDone

@@ -972,7 +972,7 @@ Public Class frmBCCOPYDetail
                 Try
                     Select Case MH.strStatus
                         Case "03"
-                            Dim recsize As Integer = GLDSYS.VENDOR.GetSize(_MySocketProxy.ServerDataType)
+                            Dim recsize As Integer = PERPAY.M_BONUS_CODE.GetSize(_MySocketProxy.ServerDataType)
 
                             For idx As Integer = 0 To UBound(PassedRecords)
                                 Dim PERPAY_BonusCodeRecord As PERPAY.M_BONUS_CODE

@@ -270,7 +270,7 @@ Public Class frmDOUPDT
     Private Sub GetRecord()
 
 
-        Dim l_searchParm As TELTANORSystem.Databases.PERPAY.DOUPDT.DOUPDTSearchParms = EntryPoint._DOUPDT.SearchParms
+        Dim l_searchParm As DOUPDT.DOUPDTSearchParms = EntryPoint._DOUPDT.SearchParms
         l_searchParm.District = TELTANORClass.UserDiNo
         ' The modified parameters are written back before GetRecord so the request uses the user's
         ' district.

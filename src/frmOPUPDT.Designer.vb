@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmOPUPDT
-    Inherits TELTANORSystem.TELTANORNetBase.VirtualDataForm
+    Inherits VirtualDataForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

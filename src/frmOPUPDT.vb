@@ -195,7 +195,7 @@ Public Class frmOPUPDT
             ' The 8-character fixed-length name is split into two parts: the first 2 characters go
             ' to DiNo, characters 3 to 8 go to ProgName. For example, "01ABCDEF" gives DiNo "01"
             ' and ProgName "ABCDEF". The combo's MaxLength of 8 matches this split.
-            .DiNo = Left(TELTANORNetBase.CoreRoutines.GetFixedLengthString(cboProgName.Text, 8, " ", True), 2)
+            .DiNo = Strings.Left(TELTANORNetBase.CoreRoutines.GetFixedLengthString(cboProgName.Text, 8, " ", True), 2)
             .ProgName = Mid(TELTANORNetBase.CoreRoutines.GetFixedLengthString(cboProgName.Text, 8, " ", True), 3, 6)
             ' Parm data is always sent as exactly 50 characters, matching the field's MaxLength
             ' and the 50-column ruler shown beneath it.
@@ -268,7 +268,7 @@ Public Class frmOPUPDT
         Dim parms As OPUPDT.OPUPDTSearchParms = _OPUPDT.SearchParms
         ' This uses the same 2 + 6 split as PopXferRecord, so the delete targets the same district
         ' and option that a save would write.
-        parms.District = Left(TELTANORNetBase.CoreRoutines.GetFixedLengthString(cboProgName.Text, 8, " ", True), 2)
+        parms.District = Strings.Left(TELTANORNetBase.CoreRoutines.GetFixedLengthString(cboProgName.Text, 8, " ", True), 2)
         parms.ProgOption = Mid(TELTANORNetBase.CoreRoutines.GetFixedLengthString(cboProgName.Text, 8, " ", True), 3, 6)
         _OPUPDT.SearchParms = parms
 
@@ -299,7 +299,7 @@ Public Class frmOPUPDT
 
     Private Sub GetRecord()
         Dim parms As OPUPDT.OPUPDTSearchParms = _OPUPDT.SearchParms
-        parms.District = Left(TELTANORNetBase.CoreRoutines.GetFixedLengthString(cboProgName.Text, 8, " ", True), 2)
+        parms.District = Strings.Left(TELTANORNetBase.CoreRoutines.GetFixedLengthString(cboProgName.Text, 8, " ", True), 2)
         parms.ProgOption = Mid(TELTANORNetBase.CoreRoutines.GetFixedLengthString(cboProgName.Text, 8, " ", True), 3, 6)
         _OPUPDT.SearchParms = parms
 

@@ -24,25 +24,25 @@ Partial Class frmPBCOPY
         Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmPBCOPY))
-        Me.QssPanel2 = New QSSSystem.GUI.Controls.QSSPanel()
-        Me.cboToFY = New QSSSystem.GUI.Controls.QSSComboBox()
-        Me.cboFromFY = New QSSSystem.GUI.Controls.QSSComboBox()
-        Me.QssLabel2 = New QSSSystem.GUI.Controls.QSSLabel()
+        Me.QssPanel2 = New TELTANORSystem.GUI.Controls.TELTANORPanel()
+        Me.cboToFY = New TELTANORSystem.GUI.Controls.TELTANORComboBox()
+        Me.cboFromFY = New TELTANORSystem.GUI.Controls.TELTANORComboBox()
+        Me.QssLabel2 = New TELTANORSystem.GUI.Controls.TELTANORLabel()
         Me.btnRemoveAll = New System.Windows.Forms.Button()
         Me.btnAddAll = New System.Windows.Forms.Button()
         Me.btnRemoveRange = New System.Windows.Forms.Button()
         Me.btnAddRange = New System.Windows.Forms.Button()
         Me.Label3 = New System.Windows.Forms.Label()
-        Me.txtTo = New QSSSystem.GUI.Controls.QSSTextBox()
-        Me.txtFrom = New QSSSystem.GUI.Controls.QSSTextBox()
+        Me.txtTo = New TELTANORSystem.GUI.Controls.TELTANORTextBox()
+        Me.txtFrom = New TELTANORSystem.GUI.Controls.TELTANORTextBox()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.btnRemoveSingle = New System.Windows.Forms.Button()
         Me.btnAddSingle = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.cboDistrict = New QSSSystem.GUI.Controls.QSSComboBox()
-        Me.QssLabel1 = New QSSSystem.GUI.Controls.QSSLabel()
+        Me.cboDistrict = New TELTANORSystem.GUI.Controls.TELTANORComboBox()
+        Me.QssLabel1 = New TELTANORSystem.GUI.Controls.TELTANORLabel()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
-        Me.grdMain = New QSSSystem.GUI.Controls.QSSGridNET()
+        Me.grdMain = New TELTANORSystem.GUI.Controls.TELTANORGridNET()
         Me.tsGrid = New System.Windows.Forms.ToolStrip()
         Me.tsbMergeAll = New System.Windows.Forms.ToolStripButton()
         Me.tsbOverwriteAll = New System.Windows.Forms.ToolStripButton()
@@ -102,8 +102,8 @@ Partial Class frmPBCOPY
         Me.QssPanel2.Controls.Add(Me.cboDistrict)
         Me.QssPanel2.Controls.Add(Me.QssLabel1)
         Me.QssPanel2.Curvature = 5
-        Me.QssPanel2.CurveMode = QSSSystem.GUI.Controls.CornerCurveMode.CurveComplete
-        Me.QssPanel2.GradientMode = QSSSystem.GUI.Controls.LinearGradientMode.Horizontal
+        Me.QssPanel2.CurveMode = TELTANORSystem.GUI.Controls.CornerCurveMode.CurveComplete
+        Me.QssPanel2.GradientMode = TELTANORSystem.GUI.Controls.LinearGradientMode.Horizontal
         Me.QssPanel2.Location = New System.Drawing.Point(12, 82)
         Me.QssPanel2.Name = "QssPanel2"
         Me.QssPanel2.Padding = New System.Windows.Forms.Padding(10)
@@ -116,7 +116,7 @@ Partial Class frmPBCOPY
         Me.cboToFY.AssociateLabelAutoSize = False
         Me.cboToFY.AssociateLabelHighlightOnFocus = False
         Me.cboToFY.AssociateLabelPadding = 0
-        Me.cboToFY.AssociateLabelPosition = QSSSystem.ConstantsAndStructures.QSSEnumerations.QSSCaptionlabelPosition.Left
+        Me.cboToFY.AssociateLabelPosition = TELTANORSystem.ConstantsAndStructures.TELTANOREnumerations.TELTANORCaptionlabelPosition.Left
         Me.cboToFY.AssociateLabelText = Nothing
         Me.cboToFY.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.Append
         Me.cboToFY.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
@@ -127,7 +127,7 @@ Partial Class frmPBCOPY
         Me.cboToFY.Editable = True
         Me.cboToFY.FormattingEnabled = True
         Me.cboToFY.GrowOnGotFocus = False
-        Me.cboToFY.GrowToFit = QSSSystem.ConstantsAndStructures.QSSEnumerations.QSSControlGrowToFitSpecs.None
+        Me.cboToFY.GrowToFit = TELTANORSystem.ConstantsAndStructures.TELTANOREnumerations.TELTANORControlGrowToFitSpecs.None
         Me.cboToFY.HasAssociateLabel = False
         Me.cboToFY.IntegralHeight = False
         Me.cboToFY.IsMasterFile = False
@@ -142,7 +142,7 @@ Partial Class frmPBCOPY
         Me.cboFromFY.AssociateLabelAutoSize = False
         Me.cboFromFY.AssociateLabelHighlightOnFocus = False
         Me.cboFromFY.AssociateLabelPadding = 0
-        Me.cboFromFY.AssociateLabelPosition = QSSSystem.ConstantsAndStructures.QSSEnumerations.QSSCaptionlabelPosition.Left
+        Me.cboFromFY.AssociateLabelPosition = TELTANORSystem.ConstantsAndStructures.TELTANOREnumerations.TELTANORCaptionlabelPosition.Left
         Me.cboFromFY.AssociateLabelText = Nothing
         Me.cboFromFY.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.Append
         Me.cboFromFY.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
@@ -153,7 +153,7 @@ Partial Class frmPBCOPY
         Me.cboFromFY.Editable = True
         Me.cboFromFY.FormattingEnabled = True
         Me.cboFromFY.GrowOnGotFocus = False
-        Me.cboFromFY.GrowToFit = QSSSystem.ConstantsAndStructures.QSSEnumerations.QSSControlGrowToFitSpecs.None
+        Me.cboFromFY.GrowToFit = TELTANORSystem.ConstantsAndStructures.TELTANOREnumerations.TELTANORControlGrowToFitSpecs.None
         Me.cboFromFY.HasAssociateLabel = False
         Me.cboFromFY.IntegralHeight = False
         Me.cboFromFY.IsMasterFile = False
@@ -228,13 +228,13 @@ Partial Class frmPBCOPY
         Me.txtTo.AssociateLabelAutoSize = False
         Me.txtTo.AssociateLabelHighlightOnFocus = False
         Me.txtTo.AssociateLabelPadding = 0
-        Me.txtTo.AssociateLabelPosition = QSSSystem.ConstantsAndStructures.QSSEnumerations.QSSCaptionlabelPosition.Left
+        Me.txtTo.AssociateLabelPosition = TELTANORSystem.ConstantsAndStructures.TELTANOREnumerations.TELTANORCaptionlabelPosition.Left
         Me.txtTo.AssociateLabelText = Nothing
         Me.txtTo.BackColor = System.Drawing.Color.FromArgb(CType(CType(240, Byte), Integer), CType(CType(248, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.txtTo.BackColorOnFocus = System.Drawing.Color.FromArgb(CType(CType(240, Byte), Integer), CType(CType(248, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.txtTo.BackColorOnUnEditable = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(205, Byte), Integer))
         Me.txtTo.ChangeBackColorOnFocus = True
-        Me.txtTo.ContentSpec = QSSSystem.ConstantsAndStructures.QSSEnumerations.QSSTextSpec.GeneralText
+        Me.txtTo.ContentSpec = TELTANORSystem.ConstantsAndStructures.TELTANOREnumerations.TELTANORTextSpec.GeneralText
         Me.txtTo.Editable = True
         Me.txtTo.EnforceLowerCase = False
         Me.txtTo.EnforceNormalCase = False
@@ -256,13 +256,13 @@ Partial Class frmPBCOPY
         Me.txtFrom.AssociateLabelAutoSize = False
         Me.txtFrom.AssociateLabelHighlightOnFocus = False
         Me.txtFrom.AssociateLabelPadding = 0
-        Me.txtFrom.AssociateLabelPosition = QSSSystem.ConstantsAndStructures.QSSEnumerations.QSSCaptionlabelPosition.Left
+        Me.txtFrom.AssociateLabelPosition = TELTANORSystem.ConstantsAndStructures.TELTANOREnumerations.TELTANORCaptionlabelPosition.Left
         Me.txtFrom.AssociateLabelText = Nothing
         Me.txtFrom.BackColor = System.Drawing.Color.FromArgb(CType(CType(240, Byte), Integer), CType(CType(248, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.txtFrom.BackColorOnFocus = System.Drawing.Color.FromArgb(CType(CType(240, Byte), Integer), CType(CType(248, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.txtFrom.BackColorOnUnEditable = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(205, Byte), Integer))
         Me.txtFrom.ChangeBackColorOnFocus = True
-        Me.txtFrom.ContentSpec = QSSSystem.ConstantsAndStructures.QSSEnumerations.QSSTextSpec.GeneralText
+        Me.txtFrom.ContentSpec = TELTANORSystem.ConstantsAndStructures.TELTANOREnumerations.TELTANORTextSpec.GeneralText
         Me.txtFrom.Editable = True
         Me.txtFrom.EnforceLowerCase = False
         Me.txtFrom.EnforceNormalCase = False
@@ -319,7 +319,7 @@ Partial Class frmPBCOPY
         Me.cboDistrict.AssociateLabelAutoSize = False
         Me.cboDistrict.AssociateLabelHighlightOnFocus = False
         Me.cboDistrict.AssociateLabelPadding = 0
-        Me.cboDistrict.AssociateLabelPosition = QSSSystem.ConstantsAndStructures.QSSEnumerations.QSSCaptionlabelPosition.Left
+        Me.cboDistrict.AssociateLabelPosition = TELTANORSystem.ConstantsAndStructures.TELTANOREnumerations.TELTANORCaptionlabelPosition.Left
         Me.cboDistrict.AssociateLabelText = Nothing
         Me.cboDistrict.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.Append
         Me.cboDistrict.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
@@ -330,7 +330,7 @@ Partial Class frmPBCOPY
         Me.cboDistrict.Editable = True
         Me.cboDistrict.FormattingEnabled = True
         Me.cboDistrict.GrowOnGotFocus = False
-        Me.cboDistrict.GrowToFit = QSSSystem.ConstantsAndStructures.QSSEnumerations.QSSControlGrowToFitSpecs.None
+        Me.cboDistrict.GrowToFit = TELTANORSystem.ConstantsAndStructures.TELTANOREnumerations.TELTANORControlGrowToFitSpecs.None
         Me.cboDistrict.HasAssociateLabel = False
         Me.cboDistrict.IsMasterFile = False
         Me.cboDistrict.Location = New System.Drawing.Point(611, 27)
@@ -389,7 +389,7 @@ Partial Class frmPBCOPY
         DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.grdMain.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle2
         Me.grdMain.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.grdMain.ColumnType = QSSSystem.GUI.Controls.QSSGridNET.GridColumnType.Regular
+        Me.grdMain.ColumnType = TELTANORSystem.GUI.Controls.TELTANORGridNET.GridColumnType.Regular
         DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle3.BackColor = System.Drawing.SystemColors.Window
         DataGridViewCellStyle3.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -675,11 +675,11 @@ Partial Class frmPBCOPY
     Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents tsbPrintForm As System.Windows.Forms.ToolStripButton
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
-    Friend WithEvents QssPanel2 As QSSSystem.GUI.Controls.QSSPanel
-    Friend WithEvents QssLabel1 As QSSSystem.GUI.Controls.QSSLabel
+    Friend WithEvents QssPanel2 As TELTANORSystem.GUI.Controls.TELTANORPanel
+    Friend WithEvents QssLabel1 As TELTANORSystem.GUI.Controls.TELTANORLabel
     Friend WithEvents tsGrid As System.Windows.Forms.ToolStrip
     Friend WithEvents tsbMergeAll As System.Windows.Forms.ToolStripButton
-    Friend WithEvents grdMain As QSSSystem.GUI.Controls.QSSGridNET
+    Friend WithEvents grdMain As TELTANORSystem.GUI.Controls.TELTANORGridNET
     Friend WithEvents tsbOverwriteAll As System.Windows.Forms.ToolStripButton
     Friend WithEvents tsbReplaceAll As System.Windows.Forms.ToolStripButton
     Friend WithEvents tsmOverwriteAll As System.Windows.Forms.ToolStripMenuItem
@@ -694,17 +694,17 @@ Partial Class frmPBCOPY
     Friend WithEvents btnRemoveSingle As System.Windows.Forms.Button
     Friend WithEvents btnAddSingle As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents cboDistrict As QSSSystem.GUI.Controls.QSSComboBox
+    Friend WithEvents cboDistrict As TELTANORSystem.GUI.Controls.TELTANORComboBox
     Friend WithEvents _GridBindingSource As BindingSource
-    Friend WithEvents txtFrom As QSSSystem.GUI.Controls.QSSTextBox
+    Friend WithEvents txtFrom As TELTANORSystem.GUI.Controls.TELTANORTextBox
     Friend WithEvents Label2 As Label
     Friend WithEvents Label3 As Label
-    Friend WithEvents txtTo As QSSSystem.GUI.Controls.QSSTextBox
+    Friend WithEvents txtTo As TELTANORSystem.GUI.Controls.TELTANORTextBox
     Friend WithEvents btnRemoveRange As Button
     Friend WithEvents btnAddRange As Button
     Friend WithEvents btnRemoveAll As Button
     Friend WithEvents btnAddAll As Button
-    Friend WithEvents cboToFY As QSSSystem.GUI.Controls.QSSComboBox
-    Friend WithEvents cboFromFY As QSSSystem.GUI.Controls.QSSComboBox
-    Friend WithEvents QssLabel2 As QSSSystem.GUI.Controls.QSSLabel
+    Friend WithEvents cboToFY As TELTANORSystem.GUI.Controls.TELTANORComboBox
+    Friend WithEvents cboFromFY As TELTANORSystem.GUI.Controls.TELTANORComboBox
+    Friend WithEvents QssLabel2 As TELTANORSystem.GUI.Controls.TELTANORLabel
 End Class

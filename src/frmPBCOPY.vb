@@ -1,8 +1,8 @@
-Imports QSSSystem
-Imports QSSSystem.ConstantsAndStructures.QSSEnumerations
-Imports QSSSystem.ConstantsAndStructures
-Imports QSSSystem.QSSNetBase
-Imports QSSSystem.GUI.Controls
+Imports TELTANORSystem
+Imports TELTANORSystem.ConstantsAndStructures.TELTANOREnumerations
+Imports TELTANORSystem.ConstantsAndStructures
+Imports TELTANORSystem.TELTANORNetBase
+Imports TELTANORSystem.GUI.Controls
 
 ''' <summary>
 ''' PB Bonus Code Screen
@@ -163,13 +163,13 @@ Public Class frmPBCOPY
     ''' Status strip manager of this form
     ''' </summary>
     ''' <remarks></remarks>
-    Private _SSManager As QSSNetBase.QSSStatusStripManager
+    Private _SSManager As TELTANORNetBase.TELTANORStatusStripManager
 
     Private _OptionCol As New System.Windows.Forms.DataGridViewComboBoxColumn()
     Private _LookupCol As New System.Windows.Forms.DataGridViewButtonColumn()
     Private _Lookup2Col As New System.Windows.Forms.DataGridViewButtonColumn()
 
-    Private _MySocket As QSSNetBase.QSSSocketProxy
+    Private _MySocket As TELTANORNetBase.TELTANORSocketProxy
     Private _DBErrorMessage As String = ""
     Private _DBErrorSuccess As Boolean = True
     Private _NumOfRecsReturned As Integer = -1
@@ -180,7 +180,7 @@ Public Class frmPBCOPY
     Private _dtAllOptions As New DataTable
     Private _dtOneOption As New DataTable
 
-    Private WithEvents inpMain As QSSSystem.QSSInstaPrint = New QSSSystem.QSSInstaPrint()
+    Private WithEvents inpMain As TELTANORSystem.TELTANORInstaPrint = New TELTANORSystem.TELTANORInstaPrint()
 
     Dim _FormClosing As Boolean = False
 
@@ -258,7 +258,7 @@ Public Class frmPBCOPY
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property SSManager() As QSSNetBase.QSSStatusStripManager
+    Public ReadOnly Property SSManager() As TELTANORNetBase.TELTANORStatusStripManager
         Get
             Return _SSManager
         End Get
@@ -334,9 +334,9 @@ Public Class frmPBCOPY
             Try
                 ' Both a Nothing and a blank save location fall back to the user's temp folder.
                 If inpMain.FileSaveLocation Is Nothing Then
-                    inpMain.FileSaveLocation = QSSSystem.QSSNetBase.QSSGlobal.QSSPathDataQCCUser & "\temp\"
+                    inpMain.FileSaveLocation = TELTANORSystem.TELTANORNetBase.TELTANORGlobal.TELTANORPathDataQCCUser & "\temp\"
                 ElseIf inpMain.FileSaveLocation.Trim = "" Then
-                    inpMain.FileSaveLocation = QSSSystem.QSSNetBase.QSSGlobal.QSSPathDataQCCUser & "\temp\"
+                    inpMain.FileSaveLocation = TELTANORSystem.TELTANORNetBase.TELTANORGlobal.TELTANORPathDataQCCUser & "\temp\"
                 End If
                 inpMain.ClearText()
                 inpMain.AddLine("                       Position Control Bonus Code Update Report", 0)
@@ -448,7 +448,7 @@ Public Class frmPBCOPY
     ''' <param name="data"></param>
     ''' <param name="mode"></param>
     ''' <remarks></remarks>
-    Public Overrides Sub DisplayData(ByVal data As Object, ByVal mode As ConstantsAndStructures.QSSEnumerations.DATA_FORM_MODE)
+    Public Overrides Sub DisplayData(ByVal data As Object, ByVal mode As ConstantsAndStructures.TELTANOREnumerations.DATA_FORM_MODE)
 
     End Sub
 
@@ -538,7 +538,7 @@ Public Class frmPBCOPY
     ''' </summary>
     ''' <param name="mode"></param>
     ''' <remarks></remarks>
-    Public Overrides Sub SetFormMode(ByVal mode As ConstantsAndStructures.QSSEnumerations.DATA_FORM_MODE)
+    Public Overrides Sub SetFormMode(ByVal mode As ConstantsAndStructures.TELTANOREnumerations.DATA_FORM_MODE)
 
     End Sub
 
@@ -573,18 +573,18 @@ Public Class frmPBCOPY
 
     Private Sub frmPBCOPY_Load(sender As Object, e As EventArgs) Handles Me.Load
 
-        grdMain.FileSaveLocation = QSSSystem.QSSNetBase.QSSGlobal.QSSPathDataQCCUser & "\temp\"
+        grdMain.FileSaveLocation = TELTANORSystem.TELTANORNetBase.TELTANORGlobal.TELTANORPathDataQCCUser & "\temp\"
         ' LoadDropdowns must run before SetupForm. FormatMainGrid reads cboFromFY and cboToFY for
         ' the count headers, and the option column gets its list from LoadDropdowns.
         LoadDropdowns()
         SetupForm()
-        QSSSystem.QSSNetBase.SaveCustomSettings.LoadFormSettings(Me, 1117, 650, "")
+        TELTANORSystem.TELTANORNetBase.SaveCustomSettings.LoadFormSettings(Me, 1117, 650, "")
     End Sub
 
     Private Sub frmPBCOPY_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        QSSSystem.QSSNetBase.SaveCustomSettings.SaveFormSettings(Me, "")
+        TELTANORSystem.TELTANORNetBase.SaveCustomSettings.SaveFormSettings(Me, "")
         ' The grid key must match the one FormatMainGrid passes to LoadGridSettings.
-        QSSSystem.QSSNetBase.SaveCustomSettings.SaveGridSettings(grdMain, True, True, True, "frmPBCOPYGrid")
+        TELTANORSystem.TELTANORNetBase.SaveCustomSettings.SaveGridSettings(grdMain, True, True, True, "frmPBCOPYGrid")
     End Sub
 
     Private Sub frmPBCOPY_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
@@ -595,11 +595,11 @@ Public Class frmPBCOPY
     End Sub
 
     Private Sub frmPBCOPY_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        modGlobal.UpdateFormCaption(Me, QSSClass.UserDiNo, _ScreenTitle)
+        modGlobal.UpdateFormCaption(Me, TELTANORClass.UserDiNo, _ScreenTitle)
     End Sub
 
     Private Sub frmPBCOPY_Resize(sender As Object, e As EventArgs) Handles Me.Resize
-        modGlobal.UpdateFormCaption(Me, QSSClass.UserDiNo, _ScreenTitle)
+        modGlobal.UpdateFormCaption(Me, TELTANORClass.UserDiNo, _ScreenTitle)
     End Sub
     Private Sub cboFromFY_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboToFY.SelectedIndexChanged, cboFromFY.SelectedIndexChanged
         Try
@@ -1133,7 +1133,7 @@ Public Class frmPBCOPY
         Try
             If Me.Cursor = Cursors.WaitCursor Then Exit Sub
             Me.Cursor = Cursors.WaitCursor
-            QSSFormPrinter.PrintForm(Me, True, True)
+            TELTANORFormPrinter.PrintForm(Me, True, True)
             Return
         Catch ex As Exception
         Finally
@@ -1257,7 +1257,7 @@ Public Class frmPBCOPY
 
         ' Without global write access or a writable link node, everything is disabled regardless
         ' of the row count.
-        If Not QSSGlobal.GlobalWriteAccess Or Not CurrReferenceLinkNode.Writable Then
+        If Not TELTANORGlobal.GlobalWriteAccess Or Not CurrReferenceLinkNode.Writable Then
             tsbSave.Enabled = False
             tsbSaveClose.Enabled = False
             tsmSave.Enabled = False
@@ -1307,8 +1307,8 @@ Public Class frmPBCOPY
     Private Sub PeformStartupChores()
 
         Me.SetupToolbarAndMenus()
-        _SSManager = New QSSStatusStripManager(Me)
-        _SSManager.SetUpStatusStrips(True, True, True, False, False, False, True, True, True, QSSEnumerations.QSSStatusStripMode.FormFunctions, DATA_FORM_MODE.OPEN_MODE)
+        _SSManager = New TELTANORStatusStripManager(Me)
+        _SSManager.SetUpStatusStrips(True, True, True, False, False, False, True, True, True, TELTANOREnumerations.TELTANORStatusStripMode.FormFunctions, DATA_FORM_MODE.OPEN_MODE)
 
     End Sub
 
@@ -1317,61 +1317,61 @@ Public Class frmPBCOPY
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub SetupToolbarAndMenus()
-        Me.Icon = QSSGlobal.GetQSSIcon("icoYELLOWGEAR24")
+        Me.Icon = TELTANORGlobal.GetTELTANORIcon("icoYELLOWGEAR24")
 
         Me.tsbSave.ToolTipText = "Save [F9]"
-        Me.tsbSave.Image = QSSGlobal.GetQSSIcon("icoDISJ24").ToBitmap
+        Me.tsbSave.Image = TELTANORGlobal.GetTELTANORIcon("icoDISJ24").ToBitmap
 
         Me.tsbClose.ToolTipText = "Close [F12]"
-        Me.tsbClose.Image = QSSGlobal.GetQSSIcon("icoEXITS24").ToBitmap
+        Me.tsbClose.Image = TELTANORGlobal.GetTELTANORIcon("icoEXITS24").ToBitmap
 
         Me.tsbSaveClose.ToolTipText = "Save and Close [Ctrl + F9]"
-        Me.tsbSaveClose.Image = QSSGlobal.GetQSSIcon("icoFOLDERANDDISK24").ToBitmap
+        Me.tsbSaveClose.Image = TELTANORGlobal.GetTELTANORIcon("icoFOLDERANDDISK24").ToBitmap
 
         Me.tsbPrintForm.ToolTipText = "Print this Form [F11]"
-        Me.tsbPrintForm.Image = QSSGlobal.GetQSSIcon("icoPRINTSCREEN24").ToBitmap
+        Me.tsbPrintForm.Image = TELTANORGlobal.GetTELTANORIcon("icoPRINTSCREEN24").ToBitmap
 
         Me.tsmSave.ToolTipText = "Save"
-        Me.tsmSave.Image = QSSGlobal.GetQSSIcon("icoDISJ24").ToBitmap
+        Me.tsmSave.Image = TELTANORGlobal.GetTELTANORIcon("icoDISJ24").ToBitmap
 
         Me.tsmSaveClose.ToolTipText = "Save and Close"
-        Me.tsmSaveClose.Image = QSSGlobal.GetQSSIcon("icoFOLDERANDDISK24").ToBitmap
+        Me.tsmSaveClose.Image = TELTANORGlobal.GetTELTANORIcon("icoFOLDERANDDISK24").ToBitmap
 
         Me.tsmPrintForm.ToolTipText = "Print this Form"
-        Me.tsmPrintForm.Image = QSSGlobal.GetQSSIcon("icoPRINTSCREEN24").ToBitmap
+        Me.tsmPrintForm.Image = TELTANORGlobal.GetTELTANORIcon("icoPRINTSCREEN24").ToBitmap
 
         Me.tsmClose.ToolTipText = "Close this Form"
-        Me.tsmClose.Image = QSSGlobal.GetQSSIcon("icoEXITS24").ToBitmap
+        Me.tsmClose.Image = TELTANORGlobal.GetTELTANORIcon("icoEXITS24").ToBitmap
 
         Me.tsbOverwriteAll.ToolTipText = "Overwrite All [Ctrl + F7]"
-        Me.tsbOverwriteAll.Image = QSSGlobal.GetQSSIcon("icoOPEN24").ToBitmap
+        Me.tsbOverwriteAll.Image = TELTANORGlobal.GetTELTANORIcon("icoOPEN24").ToBitmap
 
         Me.tsmOverwriteAll.ToolTipText = "Overwrite All District"
-        Me.tsmOverwriteAll.Image = QSSGlobal.GetQSSIcon("icoOPEN24").ToBitmap
+        Me.tsmOverwriteAll.Image = TELTANORGlobal.GetTELTANORIcon("icoOPEN24").ToBitmap
 
         Me.tsbMergeAll.ToolTipText = "Merge All[Ctrl + F6]"
-        Me.tsbMergeAll.Image = QSSGlobal.GetQSSIcon("icoCLOSEALLOPEN24").ToBitmap
+        Me.tsbMergeAll.Image = TELTANORGlobal.GetTELTANORIcon("icoCLOSEALLOPEN24").ToBitmap
 
         Me.tsmMergeAll.ToolTipText = "Merge All"
-        Me.tsmMergeAll.Image = QSSGlobal.GetQSSIcon("icoCLOSEALLOPEN24").ToBitmap
+        Me.tsmMergeAll.Image = TELTANORGlobal.GetTELTANORIcon("icoCLOSEALLOPEN24").ToBitmap
 
         Me.tsbReplaceAll.ToolTipText = "Replace All [Ctrl + F8]"
-        Me.tsbReplaceAll.Image = QSSGlobal.GetQSSIcon("icoDeleteReqn_24").ToBitmap
+        Me.tsbReplaceAll.Image = TELTANORGlobal.GetTELTANORIcon("icoDeleteReqn_24").ToBitmap
 
         Me.tsmReplaceAll.ToolTipText = "Replace All"
-        Me.tsmReplaceAll.Image = QSSGlobal.GetQSSIcon("icoDeleteReqn_24").ToBitmap
+        Me.tsmReplaceAll.Image = TELTANORGlobal.GetTELTANORIcon("icoDeleteReqn_24").ToBitmap
 
         Me.tsbGridOutput.ToolTipText = "Grid Output [Shift + F11]"
-        Me.tsbGridOutput.Image = QSSGlobal.GetQSSIcon("icoTABLE24").ToBitmap
+        Me.tsbGridOutput.Image = TELTANORGlobal.GetTELTANORIcon("icoTABLE24").ToBitmap
 
         Me.tsmGridOutput.ToolTipText = "Grid Output"
-        Me.tsmGridOutput.Image = QSSGlobal.GetQSSIcon("icoTABLE24").ToBitmap
+        Me.tsmGridOutput.Image = TELTANORGlobal.GetTELTANORIcon("icoTABLE24").ToBitmap
 
         Me.tsbClearOption.ToolTipText = "Clear Option [F3]"
-        Me.tsbClearOption.Image = QSSGlobal.GetQSSIcon("icoREFRESH24").ToBitmap
+        Me.tsbClearOption.Image = TELTANORGlobal.GetTELTANORIcon("icoREFRESH24").ToBitmap
 
         Me.tsmClearOption.ToolTipText = "Clear Option"
-        Me.tsmClearOption.Image = QSSGlobal.GetQSSIcon("icoREFRESH24").ToBitmap
+        Me.tsmClearOption.Image = TELTANORGlobal.GetTELTANORIcon("icoREFRESH24").ToBitmap
 
     End Sub
 
@@ -1380,7 +1380,7 @@ Public Class frmPBCOPY
             cboDistrict.DataSource = EntryPoint._DistrictRecord.DistrictDropdown(False, True)
             cboDistrict.DisplayMember = "Display"
             cboDistrict.ValueMember = "No"
-            cboDistrict.SelectedValue = QSSClass.UserDiNo
+            cboDistrict.SelectedValue = TELTANORClass.UserDiNo
 
         Catch ex As Exception
         End Try
@@ -1409,7 +1409,7 @@ Public Class frmPBCOPY
                 .DataSource = dtF
                 .DisplayMember = "Display"
                 .ValueMember = "No"
-                .SelectedValue = getFullYear(QSSClass.UserYear.ToString)
+                .SelectedValue = getFullYear(TELTANORClass.UserYear.ToString)
             End With
         Catch ex As Exception
         End Try
@@ -1438,7 +1438,7 @@ Public Class frmPBCOPY
                 .ValueMember = "No"
                 ' The to-year defaults to the year after the user's year, e.g. a user year of 24
                 ' gives "25" before getFullYear.
-                .SelectedValue = getFullYear((CInt(QSSClass.UserYear.ToString) + 1).ToString.PadLeft(2, "0"c))
+                .SelectedValue = getFullYear((CInt(TELTANORClass.UserYear.ToString) + 1).ToString.PadLeft(2, "0"c))
             End With
         Catch ex As Exception
         End Try
@@ -1698,7 +1698,7 @@ Public Class frmPBCOPY
         End With
 
         ' Saved grid settings are loaded after all columns exist, so they can be applied to them.
-        QSSSystem.QSSNetBase.SaveCustomSettings.LoadGridSettings(grdMain, True, True, False, "frmPBCOPYGrid")
+        TELTANORSystem.TELTANORNetBase.SaveCustomSettings.LoadGridSettings(grdMain, True, True, False, "frmPBCOPYGrid")
     End Sub
 #Region "Database functions"
 
@@ -1727,8 +1727,8 @@ Public Class frmPBCOPY
         AddHandler EntryPoint._SCB.NotifyServerTimeout, AddressOf HandleTimeout
 
         _MySocket = EntryPoint._MySocketProxy
-        _MySocket.TaskInfo = New QSSDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-        Dim CommandInfo As New QSSDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "01", "00", "N", sTranString)
+        _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
+        Dim CommandInfo As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "01", "00", "N", sTranString)
         With _MySocket
             .CommandInfo = CommandInfo
             .SendCommand(.TaskInfo, .CommandInfo)
@@ -1755,7 +1755,7 @@ Public Class frmPBCOPY
 
         Return _DBErrorSuccess
     End Function
-    Private Sub ProcessGetBonusCodeInfo(ByVal sender As Object, ByRef MH As QSSNetBase.QSSSocketProxy.MessageHeaderNET, ByVal strInfo As String, ByVal ServerReqStatus As QSSNetBase.QSSSocketProxy.ServerRequestStatus)
+    Private Sub ProcessGetBonusCodeInfo(ByVal sender As Object, ByRef MH As TELTANORNetBase.TELTANORSocketProxy.MessageHeaderNET, ByVal strInfo As String, ByVal ServerReqStatus As TELTANORNetBase.TELTANORSocketProxy.ServerRequestStatus)
 
         ' The callback object is shared, so this only acts on replies to command 07 option 01;
         ' option 03 replies belong to the save.
@@ -1857,8 +1857,8 @@ Public Class frmPBCOPY
         AddHandler EntryPoint._SCB.NotifyServerTimeout, AddressOf HandleTimeout
 
         _MySocket = EntryPoint._MySocketProxy
-        _MySocket.TaskInfo = New QSSDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-        Dim CommandInfo As New QSSDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "03", "00", "N", sTranString)
+        _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
+        Dim CommandInfo As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "03", "00", "N", sTranString)
         With _MySocket
             .CommandInfo = CommandInfo
             .SendCommand(.TaskInfo, .CommandInfo)
@@ -1882,7 +1882,7 @@ Public Class frmPBCOPY
 
         Return _DBErrorSuccess
     End Function
-    Private Sub ProcessSaveBonusCodeInfo(ByVal sender As Object, ByRef MH As QSSNetBase.QSSSocketProxy.MessageHeaderNET, ByVal strInfo As String, ByVal ServerReqStatus As QSSNetBase.QSSSocketProxy.ServerRequestStatus)
+    Private Sub ProcessSaveBonusCodeInfo(ByVal sender As Object, ByRef MH As TELTANORNetBase.TELTANORSocketProxy.MessageHeaderNET, ByVal strInfo As String, ByVal ServerReqStatus As TELTANORNetBase.TELTANORSocketProxy.ServerRequestStatus)
 
         ' Only replies to command 07 option 03, the save request, are taken here.
         If MH.strCmd = "07" And MH.strOption = "03" Then
@@ -1980,7 +1980,7 @@ Public Class frmPBCOPY
         EntryPoint._IsProcessing = False
 
         Try
-            QSSGlobal.CloseProgress()
+            TELTANORGlobal.CloseProgress()
         Catch ex As Exception
         End Try
 

@@ -1176,7 +1176,7 @@ Public Class frmPBCOPYDetail
             Else
 
                 '*** Break up the records
-                Dim HoldRecords() As String = modGlobal.SplitRecords(Records, CInt(MH.strRec_Size))
+                Dim HoldRecords() As String = EntryPoint.SplitRecords(Records, CInt(MH.strRec_Size))
 
                 Try
 
@@ -1187,7 +1187,7 @@ Public Class frmPBCOPYDetail
                         Case "03"
 
                             '*** Get size
-                            Dim recSize As Integer = TELTANORSystem.Databases.GLDSYS.VENDOR.GetSize(EntryPoint._MySocketProxy.ServerDataType)
+                            Dim recSize As Integer = TELTANORSystem.Databases.PERPAY.M_PC_BONUS_CODE.GetSize(EntryPoint._MySocketProxy.ServerDataType)
 
                             '*** Store the retrieved records
                             For i As Integer = 0 To UBound(HoldRecords)
@@ -1869,7 +1869,7 @@ Public Class frmPBCOPYDetail
             Else
 
                 '*** Break up the records
-                Dim HoldRecords() As String = modGlobal.SplitRecords(Records, CInt(MH.strRec_Size))
+                Dim HoldRecords() As String = EntryPoint.SplitRecords(Records, CInt(MH.strRec_Size))
 
                 Try
 

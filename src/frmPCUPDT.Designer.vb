@@ -2,7 +2,7 @@ Imports TELTANORSystem
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmPCUPDT
-    Inherits TELTANORNetBase.VirtualDataForm
+    Inherits VirtualDataForm
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

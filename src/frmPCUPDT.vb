@@ -4,7 +4,7 @@ Imports TELTANORSystem.GUI.Controls
 Imports TELTANORSystem.TELTANORNetBase
 
 Public Class frmPCUPDT
-    Inherits TELTANORNetBase.VirtualDataForm
+    Inherits VirtualDataForm
 
 #Region " Windows Form Designer generated code "
     ''' <summary>

@@ -107,8 +107,8 @@ Module EntryPoint
 
         ' Registered before anything else, so failures during connection and loading are also
         ' logged and reported.
-        AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf TELTANORExceptionManager.TELTANORUnhandledApplicationExceptionHandler
-        AddHandler System.Windows.Forms.Application.ThreadException, AddressOf TELTANORExceptionManager.TELTANORThreadExceptionHandler
+        AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf TELTANORUnhandledExceptionHandler
+        AddHandler System.Windows.Forms.Application.ThreadException, AddressOf TELTANORThreadExceptionHandler
 
         TELTANORGlobal.UpdateProgressIcon(TELTANORGlobal.GetTELTANORIcon("icoYELLOWGEAR24"))
 
@@ -356,7 +356,7 @@ End Module
 
 Public Class ExternalRequestManager
     Private Shared _isBusy As Boolean = False
-    Private Shared theForm As IDataForm = Nothing
+    Private Shared theForm As VirtualDataForm = Nothing
     Private Shared _currReport As Request = Nothing
 
     Public Shared Function ProcessExternalFormRequest(ByVal parms() As String) As Boolean
