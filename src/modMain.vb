@@ -371,7 +371,8 @@ Public Class ExternalRequestManager
         If CurrReport Is Nothing Then Return False
         If String.IsNullOrEmpty(Trim(CurrReport.RepName)) Then Return False
 
-        theForm = Launcher.GetDataForm(GetType(ExternalRequestManager), Nothing, CurrReport)
+        Dim node As LinkNode = frmMain.GetSecuredLinkNodes()?.FirstOrDefault(Function(n) Trim(n.ModuleOrTaskName) = CurrReport.RepName)
+        theForm = Launcher.GetDataForm(GetType(ExternalRequestManager), node, CurrReport)
 
         ' Still returns True after the message, so the application ends without opening the main
         ' window.

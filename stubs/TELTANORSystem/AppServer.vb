@@ -22,12 +22,12 @@ Namespace TELTANORSystem.TELTANORNetBase
 
         Private Shared ReadOnly _tables As New Dictionary(Of String, List(Of String))
 
-        ''' <summary>The folder of the stand-in's data: TELTANOR_DATA, else the nearest stubs/data above the program.</summary>
+        ''' <summary>The folder of the stand-in's data: TELTANOR_DATA, else the nearest stubs/data above this library.</summary>
         Public Shared ReadOnly Property DataFolder As String
             Get
                 Dim env As String = Environment.GetEnvironmentVariable("TELTANOR_DATA")
                 If Not String.IsNullOrEmpty(env) Then Return env
-                Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+                Dim dir As New DirectoryInfo(Path.GetDirectoryName(GetType(AppServer).Assembly.Location))
                 While dir IsNot Nothing
                     Dim candidate As String = Path.Combine(dir.FullName, "stubs", "data")
                     If Directory.Exists(candidate) Then Return candidate

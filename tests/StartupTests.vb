@@ -1,0 +1,75 @@
+Public Class StartupTests
+
+    <Fact>
+    Public Sub StartUpShowsTheMenuWithSecurityApplied()
+        Ui.Run(Sub()
+                   Program.EnsureStarted()
+                   Dim names = MenuNodes.Select(Function(n) Trim(n.ModuleOrTaskName)).ToList
+                   Assert.Equal({"HRUTL", "OPUPDT", "PFUPDT", "DOUPDT", "PUUPDT", "PCUPDT", "PSCUPD", "PBCOPY", "BCCOPY", "HRRPT1"}, names)
+                   Dim node = Function(t As String) MenuNodes.First(Function(n) Trim(n.ModuleOrTaskName) = t)
+                   Assert.False(node("PSCUPD").Enabled)
+                   Assert.False(node("PUUPDT").Writable)
+                   Assert.True(node("OPUPDT").Enabled AndAlso node("OPUPDT").Writable)
+                   Assert.Equal("26", Presets.DefaultPresets.OPUPDT.FY)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MenuOpensEnabledTasksOnly()
+        Ui.Run(Sub()
+                   Assert.Null(Program.OpenFromMenu("PSCUPD"))
+                   Dim frm = Program.OpenFromMenu("DOUPDT")
+                   Assert.IsType(Of frmDOUPDT)(frm)
+                   Assert.Equal("DOUPDT", Trim(frm.CurrReferenceLinkNode.ModuleOrTaskName))
+                   frm.Close()
+                   Dialogs.Start()
+                   Program.OpenFromMenu("HRRPT1")
+                   Assert.Equal({"This report is under development"}, Dialogs.Shown)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CommandLineOpensTheScreenWithItsMenuNode()
+        Ui.Run(Sub()
+                   Dim frm = Program.RunCommandLine("PUUPDT")
+                   Assert.IsType(Of frmPUUPDT)(frm)
+                   Assert.False(frm.CurrReferenceLinkNode.Writable)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CommandLineRefusesAnUnknownName()
+        Ui.Run(Sub()
+                   Assert.Null(Program.RunCommandLine("NOSUCH"))
+                   Assert.Equal({"This report is under development"}, Dialogs.Shown)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RequestParseReadsKeysAndTheReportName()
+        Assert.Null(Request.Parse(Nothing))
+        Assert.Null(Request.Parse(New String() {}))
+        Dim r = Request.Parse({"OPUPDT", "input-file = in.txt", "group=abc", "other=x", "  "})
+        Assert.Equal("OPUPDT", r.RepName)
+        Assert.Equal("in.txt", r.InputFile)
+        Assert.Equal("abc", r.Group)
+        Assert.Equal("QPERSONNEL", r.ModID)
+        Assert.True(r.IsExternal)
+        Assert.Null(Request.Parse({"modid=X"}).RepName)
+    End Sub
+
+    <Fact>
+    Public Sub GetDataFormMapsEachNameToItsScreen()
+        Ui.Run(Sub()
+                   Program.EnsureStarted()
+                   Assert.Null(Launcher.GetDataForm(Nothing, Nothing, Nothing))
+                   Assert.Null(Launcher.GetDataForm(Nothing, Nothing, New Request With {.RepName = "HRRPT1"}))
+                   Dim node = MenuNodes.First(Function(n) Trim(n.ModuleOrTaskName) = "PFUPDT")
+                   Dim frm = Launcher.GetDataForm(Nothing, node, New Request With {.RepName = "PFUPDT"})
+                   Assert.IsType(Of frmPFUPDT)(frm)
+                   Assert.Equal("PFUPDT", frm.ID)
+                   frm.Dispose()
+               End Sub)
+    End Sub
+
+End Class
