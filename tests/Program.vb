@@ -32,6 +32,7 @@ Friend Module Program
     ''' <summary>Opens a screen from the main window's menu node, as a double-click does.</summary>
     Function OpenFromMenu(task As String) As VirtualDataForm
         EnsureStarted()
+        Dialogs.Start()
         Dim menu As New frmMain
         menu.OpenNode(MenuNodes.First(Function(n) Trim(n.ModuleOrTaskName) = task))
         Return Application.OpenForms.OfType(Of VirtualDataForm).LastOrDefault

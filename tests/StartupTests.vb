@@ -7,7 +7,7 @@ Public Class StartupTests
                    Dim names = MenuNodes.Select(Function(n) Trim(n.ModuleOrTaskName)).ToList
                    Assert.Equal({"HRUTL", "OPUPDT", "PFUPDT", "DOUPDT", "PUUPDT", "PCUPDT", "PSCUPD", "PBCOPY", "BCCOPY", "HRRPT1"}, names)
                    Dim node = Function(t As String) MenuNodes.First(Function(n) Trim(n.ModuleOrTaskName) = t)
-                   Assert.False(node("PSCUPD").Enabled)
+                   Assert.False(node("HRRPT1").Enabled)
                    Assert.False(node("PUUPDT").Writable)
                    Assert.True(node("OPUPDT").Enabled AndAlso node("OPUPDT").Writable)
                    Assert.Equal("26", Presets.DefaultPresets.OPUPDT.FY)
@@ -17,14 +17,12 @@ Public Class StartupTests
     <Fact>
     Public Sub MenuOpensEnabledTasksOnly()
         Ui.Run(Sub()
-                   Assert.Null(Program.OpenFromMenu("PSCUPD"))
+                   Assert.Null(Program.OpenFromMenu("HRRPT1"))
+                   Assert.Empty(Dialogs.Shown)
                    Dim frm = Program.OpenFromMenu("DOUPDT")
                    Assert.IsType(Of frmDOUPDT)(frm)
                    Assert.Equal("DOUPDT", Trim(frm.CurrReferenceLinkNode.ModuleOrTaskName))
                    frm.Close()
-                   Dialogs.Start()
-                   Program.OpenFromMenu("HRRPT1")
-                   Assert.Equal({"This report is under development"}, Dialogs.Shown)
                End Sub)
     End Sub
 
@@ -38,9 +36,11 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub CommandLineRefusesAnUnknownName()
+    Public Sub CommandLineRefusesAnUnknownNameAndTheUnservedTask()
         Ui.Run(Sub()
                    Assert.Null(Program.RunCommandLine("NOSUCH"))
+                   Assert.Equal({"This report is under development"}, Dialogs.Shown)
+                   Assert.Null(Program.RunCommandLine("HRRPT1"))
                    Assert.Equal({"This report is under development"}, Dialogs.Shown)
                End Sub)
     End Sub
