@@ -17,9 +17,10 @@ Friend Module Program
     Function RunCommandLine(ParamArray args() As String) As VirtualDataForm
         EnsureStarted()
         Dim opened As VirtualDataForm = Nothing
+        Dim before = Application.OpenForms.OfType(Of VirtualDataForm).ToList
         Dim watch As New System.Windows.Forms.Timer With {.Interval = 200}
         AddHandler watch.Tick, Sub()
-                                   opened = Application.OpenForms.OfType(Of VirtualDataForm).FirstOrDefault
+                                   opened = Application.OpenForms.OfType(Of VirtualDataForm).Except(before).FirstOrDefault
                                    If opened IsNot Nothing Then watch.Stop() : opened.Close()
                                End Sub
         watch.Start()
@@ -37,4 +38,10 @@ Friend Module Program
         menu.OpenNode(MenuNodes.First(Function(n) Trim(n.ModuleOrTaskName) = task))
         Return Application.OpenForms.OfType(Of VirtualDataForm).LastOrDefault
     End Function
+
+    ''' <summary>Clicks a screen's own toolbar button or menu item, by its designer name.</summary>
+    Sub Click(frm As Form, item As String)
+        Dim p = frm.GetType.GetProperty(item, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
+        CType(p.GetValue(frm), ToolStripItem).PerformClick()
+    End Sub
 End Module
