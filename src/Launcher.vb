@@ -169,11 +169,11 @@ Public Class Launcher
                         End With
                         RemoveHandler _SCB.NotifyProcessCommand, AddressOf ProcessRequestReport
                         _IsProcessing = False
-                    ' The result object is replaced, so lines collected in JobScriptInfo are
+                    ' The result object is replaced by a failed one, so JobScriptInfo lines are
                     ' dropped and the trimmed text becomes ErrMsg.
                     Case STR_04
                         RemoveHandler _SCB.NotifyProcessCommand, AddressOf ProcessRequestReport
-                        _requestReportResult = New ReportRequestResponse(True, Nothing, Trim(strInfo))
+                        _requestReportResult = New ReportRequestResponse(False, Nothing, Trim(strInfo))
                         _IsProcessing = False
                     Case Else
                         RemoveHandler _SCB.NotifyProcessCommand, AddressOf ProcessRequestReport

@@ -30,6 +30,17 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub RequestReportRefusesAnEmptySpecWithTheReason()
+        Ui.Run(Sub()
+                   Dim r = Launch("  ")
+                   Assert.False(r.IsOK)
+                   Assert.Null(r.JobNumber)
+                   Assert.Equal("No report spec given: nothing to launch", r.ErrMsg)
+                   Assert.Equal("", r.JobScriptInfo.ToString)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub GetGLDSYSDistrictsDictionaryHoldsEveryDistrictOfBothYears()
         Ui.Run(Sub()
                    Program.EnsureStarted()
