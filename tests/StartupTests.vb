@@ -11,6 +11,8 @@ Public Class StartupTests
                    Assert.False(node("PUUPDT").Writable)
                    Assert.True(node("OPUPDT").Enabled AndAlso node("OPUPDT").Writable)
                    Assert.Equal("26", Presets.DefaultPresets.OPUPDT.FY)
+                   Assert.Equal({True, False, True}, {"03", "06", "07"}.Select(Function(d) _DistrictRecord.HasDistrictAccess(d)))
+                   Assert.Equal("07 - CENTRAL COUNTY OFFICE", _DistrictRecord("7").TrimEnd)
                End Sub)
     End Sub
 
