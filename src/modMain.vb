@@ -391,6 +391,7 @@ Public Class ExternalRequestManager
                                "Launching Report..", 95, True, False, 0)
 
         ' Blocks until the report form closes.
+        theForm.Mode = TELTANORSystem.ConstantsAndStructures.TELTANOREnumerations.DATA_FORM_MODE.INQUIRY
         Application.Run(theForm)
 
         Return True

@@ -235,8 +235,9 @@ Namespace TELTANORSystem.GUI.Controls
             Return Rows(row).Cells(col).Value
         End Function
 
+        ''' <summary>Sets a cell; an icon is shown as its bitmap.</summary>
         Public Sub SetCellValue(col As Integer, row As Integer, value As Object)
-            Rows(row).Cells(col).Value = value
+            Rows(row).Cells(col).Value = If(TypeOf value Is Icon, CType(value, Icon).ToBitmap, value)
         End Sub
 
         ''' <summary>Adds an empty row (to the bound table, when there is one) and returns its index.</summary>
@@ -248,6 +249,15 @@ Namespace TELTANORSystem.GUI.Controls
             End If
             Return Rows.Add()
         End Function
+
+        ''' <summary>A combo cell bound to a table shows the display text of its value.</summary>
+        Protected Overrides Sub OnCellFormatting(e As DataGridViewCellFormattingEventArgs)
+            Dim col = TryCast(Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
+            Dim dt As DataTable = If(col Is Nothing, Nothing, TryCast(col.DataSource, DataTable))
+            Dim hit As DataRow = dt?.Rows.Cast(Of DataRow).FirstOrDefault(Function(r) Convert.ToString(r(col.ValueMember)) = Convert.ToString(e.Value))
+            If hit IsNot Nothing Then e.Value = hit(col.DisplayMember) : e.FormattingApplied = True
+            MyBase.OnCellFormatting(e)
+        End Sub
 
         Public Sub RemoveRow(row As DataGridViewRow)
             Rows.Remove(row)
@@ -292,6 +302,7 @@ Namespace TELTANORSystem.GUI.Controls
         End Function
 
         Private Shared Function Csv(value As Object) As String
+            If TypeOf value Is Image Then value = ""
             Return """" & Convert.ToString(value).Replace("""", """""") & """"
         End Function
 

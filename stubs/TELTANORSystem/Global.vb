@@ -253,10 +253,23 @@ Namespace TELTANORSystem.TELTANORNetBase
         Public Sub SaveFormSettings(frm As Form, key As String)
         End Sub
 
-        Public Sub LoadGridSettings(grd As DataGridView, a As Boolean, b As Boolean, c As Boolean, key As String)
+        Private Function GridFile(key As String) As String
+            Return Path.Combine(TELTANORGlobal.TELTANORPathDataQCCUser, key & ".grid")
+        End Function
+
+        ''' <summary>Restores the column widths and the column order saved under the key.</summary>
+        Public Sub LoadGridSettings(grd As DataGridView, widths As Boolean, order As Boolean, c As Boolean, key As String)
+            If Not File.Exists(GridFile(key)) Then Return
+            For Each col() As String In File.ReadAllLines(GridFile(key)).Select(Function(l) l.Split(vbTab(0))).OrderBy(Function(p) CInt(p(2)))
+                If Not grd.Columns.Contains(col(0)) Then Continue For
+                If widths Then grd.Columns(col(0)).Width = CInt(col(1))
+                If order Then grd.Columns(col(0)).DisplayIndex = Math.Min(CInt(col(2)), grd.Columns.Count - 1)
+            Next
         End Sub
 
-        Public Sub SaveGridSettings(grd As DataGridView, a As Boolean, b As Boolean, c As Boolean, key As String)
+        ''' <summary>Saves each column's name, width and position in the user's data folder under the key.</summary>
+        Public Sub SaveGridSettings(grd As DataGridView, widths As Boolean, order As Boolean, c As Boolean, key As String)
+            File.WriteAllLines(GridFile(key), grd.Columns.Cast(Of DataGridViewColumn).Select(Function(col) col.Name & vbTab & col.Width & vbTab & col.DisplayIndex))
         End Sub
 
     End Module
