@@ -1280,7 +1280,7 @@ Public Class frmPBCOPY
                 Return False
             End If
             If Not IsNumeric(txtTo.Text) Then
-                MsgBox("The from range must be a numeric value.", MsgBoxStyle.Information, _ScreenTitle)
+                MsgBox("The to range must be a numeric value.", MsgBoxStyle.Information, _ScreenTitle)
                 txtTo.Focus()
                 Return False
             End If

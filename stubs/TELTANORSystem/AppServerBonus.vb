@@ -1,7 +1,9 @@
 ' Stand-in server: copies of bonus codes between fiscal years, on the bonus-code tables in stubs/data.
-' BCCOPY (08/01 counts, 08/02 codes of two years, 08/03 copy) works on PERPAY.M_BONUS_CODE. A row
-' starts with its district(2), 2-digit year(2) and code(4); requests name districts as DDD and years as
-' CCYY. Copy options: M merge (keep the To year's duplicates), O merge and overwrite, R replace all.
+' BCCOPY (08/01 counts, 08/02 codes of two years, 08/03 copy) works on PERPAY.M_BONUS_CODE, PBCOPY
+' (07/01, 07/02, 07/03) the same way on PERPAY.M_PC_BONUS_CODE, and 15/01 gives PBCOPY the bonus types
+' of HRE.BONUS_TYPE. A code row starts with its district(2), 2-digit year(2) and code(4); requests name
+' districts as DDD and years as CCYY. Copy options: M merge (keep the To year's duplicates), O merge and
+' overwrite, R replace all.
 Imports TELTANORSystem.Databases
 
 Namespace TELTANORSystem.TELTANORNetBase
@@ -18,6 +20,23 @@ Namespace TELTANORSystem.TELTANORNetBase
 
         Private Shared Function Cmd08_03(request As String) As List(Of Reply)
             Return BonusCopy("PERPAY.M_BONUS_CODE", request)
+        End Function
+
+        Private Shared Function Cmd07_01(request As String) As List(Of Reply)
+            Return BonusCounts("PERPAY.M_PC_BONUS_CODE", request)
+        End Function
+
+        Private Shared Function Cmd07_02(request As String) As List(Of Reply)
+            Return BonusCodes("PERPAY.M_PC_BONUS_CODE", PERPAY.M_PC_BONUS_CODE.GetSize(""), request)
+        End Function
+
+        Private Shared Function Cmd07_03(request As String) As List(Of Reply)
+            Return BonusCopy("PERPAY.M_PC_BONUS_CODE", request)
+        End Function
+
+        ''' <summary>The bonus types (business rules) filed under the requested key(7): key, type(4), description(50), four flags, levels(2).</summary>
+        Private Shared Function Cmd15_01(request As String) As List(Of Reply)
+            Return Records(Table("HRE.BONUS_TYPE").Where(Function(r) Part(r, 1, 7) = Part(request, 1, 7)).Select(Function(r) Part(r, 1, 67)), 67)
         End Function
 
         ''' <summary>The codes of one district (DDD) in one year (CCYY), by code.</summary>
