@@ -235,7 +235,9 @@ Namespace TELTANORSystem.TELTANORNetBase
         Public Shared Function PrintForm(frm As Form, a As Boolean, b As Boolean) As String
             Dim file As String = Path.Combine(TELTANORGlobal.TELTANORPathDataQCCUser, frm.Name & "_" & Now.ToString("yyyyMMddHHmmssfff") & ".png")
             Using bmp As New Bitmap(frm.Width, frm.Height)
-                frm.DrawToBitmap(bmp, New Rectangle(0, 0, frm.Width, frm.Height))
+                Using g As Graphics = Graphics.FromImage(bmp)
+                    g.CopyFromScreen(frm.Location, Point.Empty, frm.Size)
+                End Using
                 bmp.Save(file, Imaging.ImageFormat.Png)
             End Using
             MsgBox("The form was saved to " & file, MsgBoxStyle.Information, "Print Form")
