@@ -6,8 +6,8 @@ Imports TELTANORSystem.Databases.PERPAY
 <Serializable()> Public Class OPUPDT
 
     ''' <summary>
-    ''' Every event is raised on both success and server failure. A timeout or error raises none of
-    ''' them.
+    ''' NotifyRecordUpdated and NotifyRecordDeleted are raised on success only, the others on both
+    ''' success and server failure. A timeout or error raises none of them.
     ''' </summary>
     Public Event NotifyRetrievalDone()
     Public Event NotifyRecordUpdated()
@@ -145,7 +145,6 @@ Imports TELTANORSystem.Databases.PERPAY
                 _mainForm.DisplayStatus("")
                 TELTANORGlobal.CloseProgress()
                 _IsProcessing = False
-                RaiseEvent NotifyRecordUpdated()
             Case Else
                 _IsProcessing = True
                 _IsUpdating = False
@@ -168,10 +167,10 @@ Imports TELTANORSystem.Databases.PERPAY
                         & strInfo, MsgBoxStyle.Exclamation, _
                         TELTANORGlobal.ApplicationFriendlyName & " - Operation Failed")
 
+                _IsDeleting = False
                 _mainForm.DisplayStatus("")
                 TELTANORGlobal.CloseProgress()
                 _IsProcessing = False
-                RaiseEvent NotifyRecordDeleted()
             Case Else
                 _IsProcessing = True
                 _IsDeleting = False

@@ -16,7 +16,7 @@ Public Class frmOPUPDT
 #Region " My Module Level Variables "
 
     Private _CurrentRec As PROG_OPTION
-    Private _XferRecord As PROG_OPTION
+    Private _XferRecord As New PROG_OPTION
     Private _ProgOptsHash As Hashtable
     Private _CallType As String
     'This flag field lets us know that we need to perform any updates before selecting a new record
@@ -85,7 +85,7 @@ Public Class frmOPUPDT
         ' arrived.
         If Trim(cboProgName.Text) <> "" Then
             Try
-                qtxtParmData.Text = _ProgOptsHash(cboProgName.Text.ToString).ToString
+                qtxtParmData.Text = _ProgOptsHash(TELTANORNetBase.CoreRoutines.GetFixedLengthString(cboProgName.Text, 8, " ", True)).ToString
                 Call SaveEnable(True)
             Catch
                 qtxtParmData.Text = ""
@@ -229,7 +229,7 @@ Public Class frmOPUPDT
 
         ' The choice is remembered in _CallType because FinishedUpdating needs it. Hashtable.Add
         ' throws if the key already exists, so ADD must only be chosen when the name is absent.
-        If _ProgOptsHash.ContainsKey(cboProgName.Text) Then
+        If _ProgOptsHash.ContainsKey(TELTANORNetBase.CoreRoutines.GetFixedLengthString(cboProgName.Text, 8, " ", True)) Then
             _CallType = "UPDATE"
         Else
             _CallType = "ADD"
@@ -239,6 +239,10 @@ Public Class frmOPUPDT
         ' attached, later saves would run the completion code more than once.
         AddHandler _OPUPDT.NotifyRecordUpdated, AddressOf FinishedUpdating
         _OPUPDT.Update(_MySocketProxy, _XferRecord)
+        ' A refused update raises no event: the handler is still attached and the form still held.
+        RemoveHandler _OPUPDT.NotifyRecordUpdated, AddressOf FinishedUpdating
+        _SaveClose = False
+        Call FormHolding(False)
 
     End Function
 
@@ -263,7 +267,7 @@ Public Class frmOPUPDT
         Call Me.FormHolding(True)
 
         ' The key is captured now because the combo text can change before the delete completes.
-        _DeleteKey = cboProgName.Text
+        _DeleteKey = TELTANORNetBase.CoreRoutines.GetFixedLengthString(cboProgName.Text, 8, " ", True)
 
         Dim parms As OPUPDT.OPUPDTSearchParms = _OPUPDT.SearchParms
         ' This uses the same 2 + 6 split as PopXferRecord, so the delete targets the same district
@@ -274,6 +278,8 @@ Public Class frmOPUPDT
 
         AddHandler _OPUPDT.NotifyRecordDeleted, AddressOf FinishedDeleting
         _OPUPDT.Delete(_MySocketProxy, _XferRecord)
+        RemoveHandler _OPUPDT.NotifyRecordDeleted, AddressOf FinishedDeleting
+        Call FormHolding(False)
 
     End Function
 
@@ -468,7 +474,7 @@ Public Class frmOPUPDT
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub CentralClickHandler(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbSaveClose.Click, tsmSaveClose.Click, tsbSave.Click, tsmSave.Click, tsbClose.Click, tsmClose.Click, tsbClear.Click, tsmDelete.Click, tsbDelete.Click, tsbPrintForm.Click, tsmPrintForm.Click
+    Private Sub CentralClickHandler(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbSaveClose.Click, tsmSaveClose.Click, tsbSave.Click, tsmSave.Click, tsbClose.Click, tsmClose.Click, tsbClear.Click, tsmClear.Click, tsmDelete.Click, tsbDelete.Click, tsbPrintForm.Click, tsmPrintForm.Click
         If Not sender Is Nothing Then
             Dim tbMi As ToolStripItem
             Dim QID As String
