@@ -1,6 +1,6 @@
-' Stand-in server: the PERPAY PROG-OPTION file (03/01 read, 04/01 insert or replace, 06/01 delete) in
-' stubs/data/PROG_OPTION.txt, one PROG_OPTION record a line. A request's key is the district (3 digits)
-' at 1-3 and the name at 4-9.
+' Stand-in server: the PERPAY PROG-OPTION file (03/01 read, 04/01 insert or replace, 05/01 insert,
+' 06/01 delete) in stubs/data/PROG_OPTION.txt, one PROG_OPTION record a line. A request's key is the
+' district (3 digits) at 1-3 and the name at 4-9.
 Namespace TELTANORSystem.TELTANORNetBase
 
     Partial Public NotInheritable Class AppServer
@@ -23,6 +23,16 @@ Namespace TELTANORSystem.TELTANORNetBase
         Private Shared Function Cmd04_01(request As String) As List(Of Reply)
             Dim rec As String = Part(request, 30, OptionSize)
             Table("PROG_OPTION").RemoveAll(Function(r) Part(r, 1, 8) = Part(rec, 1, 8))
+            Table("PROG_OPTION").Add(rec)
+            Return Ok()
+        End Function
+
+        ''' <summary>As 04/01, but a record of the same key already on file is refused.</summary>
+        Private Shared Function Cmd05_01(request As String) As List(Of Reply)
+            Dim rec As String = Part(request, 30, OptionSize)
+            If Table("PROG_OPTION").Exists(Function(r) Part(r, 1, 8) = Part(rec, 1, 8)) Then
+                Return Fail("PROG-OPTION " & Trim(Part(rec, 1, 8)) & " is already on file")
+            End If
             Table("PROG_OPTION").Add(rec)
             Return Ok()
         End Function
