@@ -172,13 +172,23 @@ Namespace TELTANORSystem.GUI.Controls
         End Sub
     End Class
 
-    ''' <summary>A grid column of dates, shown as MM/dd/yyyy.</summary>
+    ''' <summary>A grid column of dates, shown as MM/dd/yyyy; ZERO_DATE shows blank.</summary>
     Public Class TELTANORDateTimePicker2Column
         Inherits DataGridViewTextBoxColumn
         Public Sub New()
+            CellTemplate = New DateCell
             DefaultCellStyle.Format = "MM/dd/yyyy"
             ValueType = GetType(Date)
         End Sub
+
+        Public Class DateCell
+            Inherits DataGridViewTextBoxCell
+            Protected Overrides Function GetFormattedValue(value As Object, rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle, valueTypeConverter As ComponentModel.TypeConverter,
+                                                           formattedValueTypeConverter As ComponentModel.TypeConverter, context As DataGridViewDataErrorContexts) As Object
+                If TypeOf value Is Date AndAlso CDate(value) = TELTANORDateTimePicker.ZERO_DATE Then Return ""
+                Return MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context)
+            End Function
+        End Class
     End Class
 
     Public Class TELTANORGridNET

@@ -255,10 +255,25 @@ Namespace TELTANORSystem.TELTANORNetBase
         Public Sub SaveFormSettings(frm As Form, key As String)
         End Sub
 
+        Private Function GridSettingsFile(key As String) As String
+            Return Path.Combine(TELTANORGlobal.TELTANORPathDataQCCUser, key & ".grid")
+        End Function
+
+        ''' <summary>Restores the column widths and order saved under key, for the columns the grid has.</summary>
         Public Sub LoadGridSettings(grd As DataGridView, a As Boolean, b As Boolean, c As Boolean, key As String)
+            If Not File.Exists(GridSettingsFile(key)) Then Return
+            For Each line As String In File.ReadAllLines(GridSettingsFile(key))
+                Dim f() As String = line.Split(ControlChars.Tab)
+                If f.Length = 3 AndAlso grd.Columns.Contains(f(0)) Then
+                    grd.Columns(f(0)).Width = CInt(f(1))
+                    grd.Columns(f(0)).DisplayIndex = Math.Min(CInt(f(2)), grd.Columns.Count - 1)
+                End If
+            Next
         End Sub
 
+        ''' <summary>Saves the grid's column widths and order under key in the user's data folder.</summary>
         Public Sub SaveGridSettings(grd As DataGridView, a As Boolean, b As Boolean, c As Boolean, key As String)
+            File.WriteAllLines(GridSettingsFile(key), grd.Columns.Cast(Of DataGridViewColumn).Select(Function(col) col.Name & ControlChars.Tab & col.Width & ControlChars.Tab & col.DisplayIndex))
         End Sub
 
     End Module
