@@ -79,7 +79,7 @@ Friend Module Dialogs
             Shown.Add(CStr(f.GetType.GetField("msgbox_text", flags).GetValue(f)))
             Dim buttons() As Button = CType(f.GetType.GetField("buttons", flags).GetValue(f), Button())
             Dim wanted As DialogResult = If(Answers.Count > 0, Answers.Dequeue, DialogResult.Yes)
-            Dim b As Button = If(buttons.FirstOrDefault(Function(x) x IsNot Nothing AndAlso x.DialogResult = wanted),
+            Dim b As Button = If(buttons.FirstOrDefault(Function(x) x IsNot Nothing AndAlso x.Text.Replace("&", "") = wanted.ToString),
                                  buttons.First(Function(x) x IsNot Nothing))
             b.PerformClick()
         Next
