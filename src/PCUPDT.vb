@@ -244,21 +244,21 @@
                     _CurrentRecords(RecPtr).PayName1 = Name1
                     _CurrentRecords(RecPtr).Date1 = Date1
                 Else
-                    _CurrentRecords(RecPtr).PayName1 = ""
+                    _CurrentRecords(RecPtr).PayName1 = Space(6)
                     _CurrentRecords(RecPtr).Date1 = TELTANORSystem.GUI.Controls.TELTANORDateTimePicker.ZERO_DATE
                 End If
                 If Name2.Trim <> "" Then
                     _CurrentRecords(RecPtr).PayName2 = Name2
                     _CurrentRecords(RecPtr).Date2 = Date2
                 Else
-                    _CurrentRecords(RecPtr).PayName2 = ""
+                    _CurrentRecords(RecPtr).PayName2 = Space(6)
                     _CurrentRecords(RecPtr).Date2 = TELTANORSystem.GUI.Controls.TELTANORDateTimePicker.ZERO_DATE
                 End If
                 If Name3.Trim <> "" Then
                     _CurrentRecords(RecPtr).PayName3 = Name3
                     _CurrentRecords(RecPtr).Date3 = Date3
                 Else
-                    _CurrentRecords(RecPtr).PayName3 = ""
+                    _CurrentRecords(RecPtr).PayName3 = Space(6)
                     _CurrentRecords(RecPtr).Date3 = TELTANORSystem.GUI.Controls.TELTANORDateTimePicker.ZERO_DATE
                 End If
                 Exit Sub

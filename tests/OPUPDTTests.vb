@@ -1,6 +1,7 @@
 Public Class OPUPDTTests
 
     Private Shared Function Open() As frmOPUPDT
+        Application.OpenForms.OfType(Of VirtualDataForm).ToList.ForEach(Sub(f) f.Close())
         AppServer.Reset()
         Return CType(Program.OpenFromMenu("OPUPDT"), frmOPUPDT)
     End Function
