@@ -234,9 +234,11 @@ Namespace TELTANORSystem.TELTANORNetBase
         ''' <summary>No printer here: saves an image of the form as a PNG in the user's data folder and says where.</summary>
         Public Shared Function PrintForm(frm As Form, a As Boolean, b As Boolean) As String
             Dim file As String = Path.Combine(TELTANORGlobal.TELTANORPathDataQCCUser, frm.Name & "_" & Now.ToString("yyyyMMddHHmmssfff") & ".png")
+            ' The part of the form that is on the screen.
+            Dim shown As Rectangle = Rectangle.Intersect(frm.Bounds, Screen.FromControl(frm).Bounds)
             Using bmp As New Bitmap(frm.Width, frm.Height)
                 Using g As Graphics = Graphics.FromImage(bmp)
-                    g.CopyFromScreen(frm.Location, Point.Empty, frm.Size)
+                    g.CopyFromScreen(shown.Location, New Point(shown.X - frm.Left, shown.Y - frm.Top), shown.Size)
                 End Using
                 bmp.Save(file, Imaging.ImageFormat.Png)
             End Using
