@@ -3,13 +3,6 @@ Imports TELTANORSystem.GUI.Controls
 
 Public Class BCCOPYTests
 
-    ''' <summary>Opens BCCOPY from the menu on freshly seeded tables, closing screens a failed test left open.</summary>
-    Friend Shared Function Open(Optional task As String = "BCCOPY") As VirtualDataForm
-        Application.OpenForms.OfType(Of VirtualDataForm).ToList.ForEach(Sub(f) f.Close())
-        AppServer.Reset()
-        Return Program.OpenFromMenu(task)
-    End Function
-
     Friend Shared Function Grid(frm As Form) As TELTANORGridNET
         Return frm.Controls.Find("grdMain", True)(0)
     End Function
@@ -59,7 +52,7 @@ Public Class BCCOPYTests
     <Fact>
     Public Sub OpensWithTheUsersDistrictsAndYearsFromMenuAndCommandLine()
         Ui.Run(Sub()
-                   Dim frm As frmBCCOPY = Open()
+                   Dim frm As frmBCCOPY = Program.OpenFresh("BCCOPY")
                    Assert.Equal("2026", frm.cboFromFY.SelectedValue)
                    Assert.Equal("2027", frm.cboToFY.SelectedValue)
                    Assert.Equal({"01", "02", "03", "04", "05", "07"}, CType(frm.cboDistrict.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r("No")))
@@ -79,7 +72,7 @@ Public Class BCCOPYTests
     <Fact>
     Public Sub AddsDistrictsWithTheirCountsAndRemovesThem()
         Ui.Run(Sub()
-                   Dim frm As frmBCCOPY = Open()
+                   Dim frm As frmBCCOPY = Program.OpenFresh("BCCOPY")
                    Press(frm, "btnAddSingle_Click")
                    Assert.Equal({"007|4|2|2|"}, Rows(frm))
                    Assert.False(frm.cboFromFY.Enabled)
@@ -108,7 +101,7 @@ Public Class BCCOPYTests
     <Fact>
     Public Sub SaveCopiesEachOptionAndReportsIt()
         Ui.Run(Sub()
-                   Dim frm As frmBCCOPY = Open()
+                   Dim frm As frmBCCOPY = Program.OpenFresh("BCCOPY")
                    frm.txtFrom.Text = "1" : frm.txtTo.Text = "5"
                    Press(frm, "btnAddRange_Click")
                    Press(frm, "tsbSave_Click")
@@ -142,7 +135,7 @@ Public Class BCCOPYTests
     <Fact>
     Public Sub DetailListsDuplicatesOrAllCodesAndViewsOneCode()
         Ui.Run(Sub()
-                   Dim frm As frmBCCOPY = Open()
+                   Dim frm As frmBCCOPY = Program.OpenFresh("BCCOPY")
                    Press(frm, "btnAddSingle_Click")
                    Dim detail = Function(f As Form) Grid(f).Rows.Cast(Of DataGridViewRow) _
                                     .Select(Function(r) r.Cells(4).Value & "|" & r.Cells(2).Value).ToList
@@ -165,7 +158,7 @@ Public Class BCCOPYTests
     <Fact>
     Public Sub GridOutputPrintAndCloseOnBothScreens()
         Ui.Run(Sub()
-                   Dim frm As frmBCCOPY = Open()
+                   Dim frm As frmBCCOPY = Program.OpenFresh("BCCOPY")
                    Press(frm, "btnAddSingle_Click")
                    Press(frm, "tsbGridOutput_Click")
                    Press(frm, "tsbPrintForm_Click")

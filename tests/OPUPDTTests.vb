@@ -1,9 +1,7 @@
 Public Class OPUPDTTests
 
     Private Shared Function Open() As frmOPUPDT
-        Application.OpenForms.OfType(Of VirtualDataForm).ToList.ForEach(Sub(f) f.Close())
-        AppServer.Reset()
-        Return CType(Program.OpenFromMenu("OPUPDT"), frmOPUPDT)
+        Return CType(Program.OpenFresh("OPUPDT"), frmOPUPDT)
     End Function
 
     Private Shared Function Row(name As String) As String

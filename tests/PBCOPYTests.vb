@@ -6,7 +6,7 @@ Public Class PBCOPYTests
     Public Sub OpensAndAddsDistrictsWithTheirCountsAndRemovesThem()
         Ui.Run(Sub()
                    Assert.IsType(Of frmPBCOPY)(Program.RunCommandLine("PBCOPY"))
-                   Dim frm As frmPBCOPY = Open("PBCOPY")
+                   Dim frm As frmPBCOPY = Program.OpenFresh("PBCOPY")
                    Assert.Equal("2026", frm.cboFromFY.SelectedValue)
                    Assert.Equal("2027", frm.cboToFY.SelectedValue)
                    Press(frm, "btnAddSingle_Click")
@@ -30,7 +30,7 @@ Public Class PBCOPYTests
     <Fact>
     Public Sub SaveCopiesEachOptionAndReportsIt()
         Ui.Run(Sub()
-                   Dim frm As frmPBCOPY = Open("PBCOPY")
+                   Dim frm As frmPBCOPY = Program.OpenFresh("PBCOPY")
                    frm.txtFrom.Text = "1" : frm.txtTo.Text = "7"
                    Press(frm, "btnAddRange_Click")
                    Press(frm, "tsbSave_Click")
@@ -57,7 +57,7 @@ Public Class PBCOPYTests
     <Fact>
     Public Sub DetailNamesEachCodesBonusTypeAndViewShowsItsLevels()
         Ui.Run(Sub()
-                   Dim frm As frmPBCOPY = Open("PBCOPY")
+                   Dim frm As frmPBCOPY = Program.OpenFresh("PBCOPY")
                    Press(frm, "btnAddSingle_Click")
                    Dim detail = Function(f As Form) Grid(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(4).Value & "|" & r.Cells(2).Value & "|" & r.Cells(6).Value).OrderBy(Function(s) s).ToList
                    ClickLookup(frm, 8, 0, Sub(f) Assert.Equal({"7000|Different|LONGEVITY BY YEARS OF SERVICE", "7020|Same|FLAT STIPEND"}, detail(f)))

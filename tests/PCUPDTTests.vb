@@ -1,9 +1,7 @@
 Public Class PCUPDTTests
 
     Private Shared Function Open() As frmPCUPDT
-        Application.OpenForms.OfType(Of VirtualDataForm).ToList.ForEach(Sub(f) f.Close())
-        AppServer.Reset()
-        Return CType(Program.OpenFromMenu("PCUPDT"), frmPCUPDT)
+        Return CType(Program.OpenFresh("PCUPDT"), frmPCUPDT)
     End Function
 
     Private Shared Function Column(frm As frmPCUPDT, col As Integer) As List(Of Object)

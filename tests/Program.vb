@@ -30,6 +30,13 @@ Friend Module Program
         Return opened
     End Function
 
+    ''' <summary>OpenFromMenu on freshly seeded tables, closing screens a failed test left open.</summary>
+    Function OpenFresh(task As String) As VirtualDataForm
+        Application.OpenForms.OfType(Of VirtualDataForm).ToList.ForEach(Sub(f) f.Close())
+        AppServer.Reset()
+        Return OpenFromMenu(task)
+    End Function
+
     ''' <summary>Opens a screen from the main window's menu node, as a double-click does.</summary>
     Function OpenFromMenu(task As String) As VirtualDataForm
         EnsureStarted()
