@@ -97,7 +97,7 @@ Public Class Request
             strKey = Trim(lst(0))
             strVal = lst(1)
             Try
-                strVal.Replace(",", Space(1))
+                strVal = strVal.Replace(",", Space(1))
             Catch ex As Exception
 
             End Try
@@ -106,7 +106,7 @@ Public Class Request
             strKey = Nothing
             strVal = Trim(str)
             Try
-                strVal.Replace(",", Space(1))
+                strVal = strVal.Replace(",", Space(1))
             Catch ex As Exception
 
             End Try

@@ -58,6 +58,9 @@ Public Class StartupTests
         Assert.Equal("QPERSONNEL", r.ModID)
         Assert.True(r.IsExternal)
         Assert.Null(Request.Parse({"modid=X"}).RepName)
+        ' A trailing comma leaves a blank that is trimmed away, with or without a key.
+        Assert.Equal("OPUPDT", Request.Parse({"OPUPDT,"}).RepName)
+        Assert.Equal("abc", Request.Parse({"group=abc,"}).Group)
     End Sub
 
     <Fact>

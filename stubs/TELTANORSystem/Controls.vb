@@ -46,6 +46,12 @@ Namespace TELTANORSystem.GUI.Controls
                 [ReadOnly] = Not value
             End Set
         End Property
+
+        ''' <summary>An Integer_Only box takes digits only.</summary>
+        Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
+            If ContentSpec = TELTANORTextSpec.Integer_Only AndAlso Not Char.IsDigit(e.KeyChar) AndAlso Not Char.IsControl(e.KeyChar) Then e.Handled = True
+            MyBase.OnKeyPress(e)
+        End Sub
     End Class
 
     Public Class TELTANORComboBox
