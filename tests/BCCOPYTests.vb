@@ -18,9 +18,18 @@ Public Class BCCOPYTests
             .Select(Function(r) String.Join("|", {1, 3, 5, 6, 7}.Select(Function(c) Convert.ToString(r.Cells(c).Value)))).ToList
     End Function
 
-    ''' <summary>Sets an option in the grid's option column, as picking it in the cell does.</summary>
+    ''' <summary>Opens a row's list in the grid's option column, as a click on the cell does, and returns it.</summary>
+    Friend Shared Function OpenOption(frm As Form, row As Integer) As ComboBox
+        Grid(frm).CurrentCell = Grid(frm).Rows(row).Cells(7)
+        Grid(frm).BeginEdit(True)
+        Return CType(Grid(frm).EditingControl, ComboBox)
+    End Function
+
+    ''' <summary>Picks an option in a row's list and leaves the cell, as a user does.</summary>
     Friend Shared Sub SetOption(frm As Form, row As Integer, opt As String)
-        Grid(frm).SetCellValue(7, row, opt)
+        Dim list = OpenOption(frm, row)
+        list.SelectedIndex = list.Items.Cast(Of Data.DataRowView).ToList.FindIndex(Function(r) r("No").ToString = opt)
+        Grid(frm).EndEdit()
     End Sub
 
     ''' <summary>Clicks a lookup cell of the current grid; the modal screen it opens is handed to inspect, then closed.</summary>
@@ -110,6 +119,8 @@ Public Class BCCOPYTests
                    Assert.Equal({"001|3|3|2|M", "002|2|0|0|M", "003|0|0|0|", "004|1|1|1|M", "005|0|1|0|"}, Rows(frm))
                    SetOption(frm, 0, "O")
                    SetOption(frm, 3, "R")
+                   ' A row's list opens on the row's own option, not the one last picked.
+                   Assert.Equal("M", OpenOption(frm, 1).SelectedValue)
                    Press(frm, "tsbSave_Click")
                    ' Overwrite: 3 codes in 2027 + 1 new; merge: 2 new; replace: the 2027 code replaced by the 2026 one.
                    Assert.Equal({"001|3|4|3|", "002|2|2|2|", "003|0|0|0|", "004|1|1|1|", "005|0|1|0|"}, Rows(frm))

@@ -92,6 +92,26 @@ Public Class PCUPDTTests
     End Sub
 
     <Fact>
+    Public Sub AKeyboardPassThroughThePayNameListsLeavesThemUnchanged()
+        Ui.Run(Sub()
+                   Dim frm = Open()
+                   Dim before = AppServer.Table("PROG_OPTION").ToList
+                   Dim cells = Function() Enumerable.Range(1, 6).Select(Function(c) Column(frm, c)).ToList
+                   Dim shown = cells()
+                   Dim press = Sub(key As Keys) GetType(DataGridView).GetMethod("ProcessDataGridViewKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.grdMain, {New KeyEventArgs(key)})
+                   frm.grdMain.CurrentCell = frm.grdMain.Rows(1).Cells(0)
+                   For i As Integer = 1 To 6 : press(Keys.Tab) : Next
+                   frm.grdMain.CurrentCell = frm.grdMain.Rows(2).Cells(0)
+                   For i As Integer = 1 To 6 : press(Keys.Right) : Next
+                   frm.grdMain.CurrentCell = frm.grdMain.Rows(0).Cells(0)
+                   Assert.Equal(shown, cells())
+                   Assert.True(frm.SaveData())
+                   Assert.Equal(before, AppServer.Table("PROG_OPTION"))
+                   frm.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SetDefaultsFillsASlotOfEveryDistrictAndClearEmptiesOne()
         Ui.Run(Sub()
                    Dim frm = Open()

@@ -275,6 +275,43 @@ Namespace TELTANORSystem.GUI.Controls
             MyBase.OnCellFormatting(e)
         End Sub
 
+        ' The list cell being edited: its editing list, and the value and list item it held when the list opened.
+        Private _list As ComboBox, _listValue As Object, _listIndex As Integer
+
+        ''' <summary>A list cell's list opens on the cell's own value (Mono's shows the item last picked in the column).</summary>
+        Protected Overrides Sub OnEditingControlShowing(e As DataGridViewEditingControlShowingEventArgs)
+            MyBase.OnEditingControlShowing(e)
+            _list = TryCast(e.Control, ComboBox)
+            If _list?.DataSource Is Nothing Then _list = Nothing : Return
+            _listValue = CurrentCell.Value
+            _list.SelectedIndex = _list.Items.Cast(Of DataRowView).ToList.FindIndex(Function(r) Convert.ToString(r(_list.ValueMember)) = Convert.ToString(_listValue))
+            _listIndex = _list.SelectedIndex
+        End Sub
+
+        ''' <summary>
+        ''' Mono commits a list cell's display text: the cell keeps the picked item's value instead, or its
+        ''' own value when no other item was picked.
+        ''' </summary>
+        Protected Overrides Sub OnCellValueChanged(e As DataGridViewCellEventArgs)
+            If _list IsNot Nothing AndAlso IsCurrentCellInEditMode AndAlso e.RowIndex = CurrentCell.RowIndex AndAlso e.ColumnIndex = CurrentCell.ColumnIndex _
+               AndAlso Convert.ToString(CurrentCell.Value) = _list.Text Then
+                If _list.SelectedIndex <> _listIndex Then _listIndex = _list.SelectedIndex : _listValue = _list.SelectedValue
+                If Not Equals(CurrentCell.Value, _listValue) Then
+                    CurrentCell.Value = _listValue
+                    Return
+                End If
+            End If
+            MyBase.OnCellValueChanged(e)
+        End Sub
+
+        ''' <summary>A click on a list cell counts as a click on its content, as under .NET (Mono raises none: its list takes the mouse).</summary>
+        Protected Overrides Sub OnCellMouseDown(e As DataGridViewCellMouseEventArgs)
+            MyBase.OnCellMouseDown(e)
+            If e.Button = MouseButtons.Left AndAlso e.ColumnIndex >= 0 AndAlso e.RowIndex >= 0 AndAlso TypeOf Columns(e.ColumnIndex) Is DataGridViewComboBoxColumn Then
+                OnCellContentClick(New DataGridViewCellEventArgs(e.ColumnIndex, e.RowIndex))
+            End If
+        End Sub
+
         Public Sub RemoveRow(row As DataGridViewRow)
             Rows.Remove(row)
         End Sub
