@@ -96,8 +96,8 @@ Public Class Launcher
 
     Private Shared _requestReportResult As ReportRequestResponse
     ''' <summary>
-    ''' Sends one report request and blocks until a status "03" or "04" reply, or an exception
-    ''' in the reply handler, clears _IsProcessing. Only one request runs at a time because the
+    ''' Sends one report request and blocks until a final reply, a timeout, or an exception in
+    ''' the reply handler, clears _IsProcessing. Only one request runs at a time because the
     ''' result and the handlers are shared.
     ''' </summary>
     Public Shared Function RequestReport(ByRef SearchSocket As TELTANORSocketProxy, Spec As IRequestParms) As ReportRequestResponse
@@ -123,10 +123,11 @@ Public Class Launcher
         ' discards every reply.
         _MySocketProxy.SendCommand(sti, New ServerCommandInfo(sti, STR_02, STR_01, STR_00, "Y", strSpec))
 
-        ' Returns only after the reply handler clears _IsProcessing.
+        ' Returns only after the reply handler or a timeout clears _IsProcessing.
         While _IsProcessing
             Application.DoEvents()
         End While
+        RemoveHandler _SCB.NotifyServerTimeout, AddressOf HandleTimeout
 
         Return _requestReportResult
     End Function
@@ -177,7 +178,7 @@ Public Class Launcher
                         _IsProcessing = False
                     Case Else
                         RemoveHandler _SCB.NotifyProcessCommand, AddressOf ProcessRequestReport
-                        '' Do nothing
+                        _IsProcessing = False
                 End Select
             Catch ex As Exception
                 ' Any exception while handling a reply ends the wait, so RequestReport returns
@@ -188,8 +189,9 @@ Public Class Launcher
         End If
     End Sub
     ''' <summary>
-    ''' Detaches both handlers after a server timeout. Each removal is wrapped separately so a
-    ''' failure in one does not skip the other.
+    ''' Detaches both handlers after a server timeout and ends the wait, so RequestReport returns
+    ''' a result that is not OK. Each removal is wrapped separately so a failure in one does not
+    ''' skip the other.
     ''' </summary>
     Private Shared Sub HandleTimeout(sender As Object)
         Try
@@ -202,6 +204,7 @@ Public Class Launcher
         Catch ex As Exception
 
         End Try
+        _IsProcessing = False
     End Sub
 
     ''' <summary>

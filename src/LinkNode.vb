@@ -260,6 +260,7 @@ Public Class LinkNode
     Protected Friend Shared Sub ProcessLinkNodeRetrieval(ByVal sender As Object, ByRef MH As TELTANORSystem.TELTANORNetBase.TELTANORSocketProxy.MessageHeaderNET, _
                                                         ByVal strInfo As String, ByVal ServerReqStatus As TELTANORSystem.TELTANORNetBase.TELTANORSocketProxy.ServerRequestStatus)
         RemoveHandler _SCB.NotifyReceiveComplete, AddressOf ProcessLinkNodeRetrieval
+        RemoveHandler _SCB.NotifyServerTimeout, AddressOf HandleTimeout
         _IsProcessing = True
         _IsFinding = False
 

@@ -41,6 +41,18 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub RequestReportEndsNotOKWhenTheServerTimesOut()
+        Ui.Run(Sub()
+                   Program.EnsureStarted()
+                   SilentServer.Arm()
+                   Dim r = Launch("<IRequestParms></IRequestParms>")
+                   Assert.False(r.IsOK)
+                   Assert.Null(r.JobNumber)
+                   Assert.True(Launch("<IRequestParms></IRequestParms>").IsOK)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub GetGLDSYSDistrictsDictionaryHoldsEveryDistrictOfBothYears()
         Ui.Run(Sub()
                    Program.EnsureStarted()

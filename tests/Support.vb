@@ -85,3 +85,36 @@ Friend Module Dialogs
         Next
     End Sub
 End Module
+
+''' <summary>
+''' A server that stops answering, for the next request only: it swallows that request's replies
+''' and, after the last of them, hands the program's own callback a timeout, or the given error,
+''' in their place. Later requests reach the program as usual.
+''' </summary>
+Friend Class SilentServer
+    Implements ISocketCallBack
+    Private ReadOnly _errnum As Integer
+    Private ReadOnly _errdesc As String
+
+    Private Sub New(errnum As Integer, errdesc As String)
+        _errnum = errnum
+        _errdesc = errdesc
+    End Sub
+
+    ''' <summary>The next request times out (errdesc Nothing) or ends in the server error.</summary>
+    Shared Sub Arm(Optional errnum As Integer = 0, Optional errdesc As String = Nothing)
+        TELTANORGlobal.RegisterSocketCallBack(New SilentServer(errnum, errdesc))
+    End Sub
+
+    Public Sub SCB_ProcessCommand(sender As Object, ByRef MH As TELTANORSocketProxy.MessageHeaderNET, strInfo As String, ServerReqStatus As TELTANORSocketProxy.ServerRequestStatus) Implements ISocketCallBack.SCB_ProcessCommand
+        If MH.strStatus <> "03" AndAlso MH.strStatus <> "04" Then Return
+        TELTANORGlobal.RegisterSocketCallBack(_SCB)
+        If _errdesc Is Nothing Then _SCB.SCB_ServerTimeout(sender) Else _SCB.SCB_ErrorInfo(sender, _errnum, _errdesc)
+    End Sub
+
+    Public Sub SCB_ServerTimeout(sender As Object) Implements ISocketCallBack.SCB_ServerTimeout
+    End Sub
+
+    Public Sub SCB_ErrorInfo(sender As Object, ByRef errnum As Integer, errdesc As String) Implements ISocketCallBack.SCB_ErrorInfo
+    End Sub
+End Class
