@@ -292,7 +292,7 @@ Public NotInheritable Class GlobalServerCalls
 
     ''' <summary>
     ''' Both reply handlers are removed because either call may be waiting. Removing a handler that
-    ''' is not attached is a no-op.
+    ''' is not attached is a no-op. The wait ends with no district, as for status 04.
     ''' </summary>
     Private Shared Sub HandleTimeout(ByVal sender As Object)
         Try
@@ -312,6 +312,8 @@ Public NotInheritable Class GlobalServerCalls
 
         Catch ex As Exception
         End Try
+        _GetGLDSYSDistrictResult = Nothing
+        _IsProcessing = False
 
     End Sub
 

@@ -267,8 +267,9 @@ Public Class LinkNode
         Dim records() As String = _SCB.Records
         If records(LBound(records)) Is Nothing Then _IsProcessing = False : Exit Sub
 
-        ' Returns Nothing when no slice is kept.
+        ' Returns Nothing when no slice is kept: then there are no results either.
         Dim split() As String = SplitRecords(records, BUFFER_LENGTH)
+        If split Is Nothing Then _IsProcessing = False : Exit Sub
         '' split the records
         ReDim _SearchResults(0)
 
@@ -282,10 +283,8 @@ Public Class LinkNode
     End Sub
 
     ''' <summary>
-    ''' Each buffer is cut into RecordLen slices. A slice starting with a space or "0" is skipped,
-    ''' but K advances only on kept slices, so a buffer is not read past its first skipped slice.
-    ''' CInt rounds half to even: 400/160 = 2.5 gives 2 slices, while 560/160 = 3.5 gives 4, the
-    ''' last only 80 characters long.
+    ''' Each buffer is cut into whole RecordLen slices; a short remainder is not a record. A slice
+    ''' starting with a space or "0" is skipped and the next slice is read after it.
     ''' </summary>
     Private Shared Function SplitRecords(ByVal RecordBuffers() As String, ByVal RecordLen As Integer) As String()
         Dim MaxRecCount As Integer = 0
@@ -295,14 +294,14 @@ Public Class LinkNode
         Dim K As Integer
         For J = LBound(RecordBuffers) To UBound(RecordBuffers)
             K = 1
-            For I = 0 To CInt(RecordBuffers(J).Length / RecordLen) - 1
+            For I = 0 To RecordBuffers(J).Length \ RecordLen - 1
                 If Not (Mid(RecordBuffers(J), K, 1) = " " OrElse Mid(RecordBuffers(J), K, 1) = "0") Then
                     MaxRecCount = MaxRecCount + 1
                     ReDim Preserve Records(MaxRecCount - 1)
                     Strings.Mid(RecordBuffers(J), K, RecordLen)
                     Records(MaxRecCount - 1) = Mid(RecordBuffers(J), K, RecordLen)
-                    K = K + RecordLen
                 End If
+                K = K + RecordLen
             Next I
         Next J
 
@@ -336,8 +335,13 @@ Public Class LinkNode
     End Function
 
     Public Overrides Function Clone() As Object
-        ' A shallow copy that does not go through the base TreeNode.Clone.
-        Return MyBase.MemberwiseClone()
+        ' The base TreeNode.Clone gives a new node outside any tree, with clones of the children;
+        ' the menu record's own fields are copied onto it.
+        Dim RetVal As LinkNode = CType(MyBase.Clone(), LinkNode)
+        For Each fld As Reflection.FieldInfo In GetType(LinkNode).GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly)
+            fld.SetValue(RetVal, fld.GetValue(Me))
+        Next
+        Return RetVal
     End Function
 
 

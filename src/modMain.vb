@@ -250,11 +250,9 @@ Module EntryPoint
 
         For N As Integer = 0 To UBound(A)
             Dim Temp As Integer = 1
-            ' Uses floating-point division, then CInt rounds to the nearest whole number (ties go
-            ' to even). With L = 6, a length of 14 gives 2.33, so 2 pieces and 2 characters
-            ' dropped. A length of 16 gives 2.67, so 3 pieces, and the last Mid(..., 13, 6) has
-            ' only 4 characters. L = 0 makes CInt overflow.
-            For x As Integer = 0 To CInt(A(N).Length / L) - 1
+            ' Whole pieces only: with L = 6, a length of 16 gives 2 pieces, and the 4 characters
+            ' left over are not a record. L = 0 throws DivideByZeroException.
+            For x As Integer = 0 To A(N).Length \ L - 1
                 LastSubN += 1
                 ' Grows the result by one slot per piece. If every input string yields no pieces,
                 ' Nothing is returned.

@@ -73,6 +73,9 @@ Public Class ReportTests
                    Assert.Equal({"003", "2026", "003", "2026", "RIVERBEND ESD"}, {d.DistNo, d.FY, d.Value.DistNo, d.Value.FY, Trim(d.Value.Name)})
                    Assert.Null(GlobalServerCalls.GetGLDSYSDistrict(TELTANORStartup.ClientSocket, "010", "2026"))
                    Assert.Null(GlobalServerCalls.GetGLDSYSDistrict(TELTANORStartup.ClientSocket, "003", "2024"))
+                   SilentServer.Arm()
+                   Assert.Null(GlobalServerCalls.GetGLDSYSDistrict(TELTANORStartup.ClientSocket, "003", "2026"))
+                   Assert.NotNull(GlobalServerCalls.GetGLDSYSDistrict(TELTANORStartup.ClientSocket, "003", "2026"))
                End Sub)
     End Sub
 

@@ -17,6 +17,37 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub MenuRetrievalSkipsBlankRecordsOnly()
+        Ui.Run(Sub()
+                   Program.EnsureStarted()
+                   Dim menu = AppServer.Table("MENU")
+                   Try
+                       menu.Insert(1, Space(160))
+                       Dim nodes = LinkNode.RetrieveAll(_MySocketProxy)
+                       Assert.Equal(menu.Select(Function(r) Trim(Mid(r, 80, 10))).Where(Function(n) n <> ""), nodes.Select(Function(n) Trim(n.ModuleOrTaskName)))
+                       menu.RemoveAll(Function(r) Trim(r) <> "")
+                       Assert.Null(LinkNode.RetrieveAll(_MySocketProxy))
+                   Finally
+                       AppServer.Reset()
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ACloneOfAMenuNodeStandsApartFromItsTree()
+        Ui.Run(Sub()
+                   Program.EnsureStarted()
+                   Dim copy = CType(MenuNodes(0).Clone, LinkNode)
+                   Dim parent As New TreeNode
+                   parent.Nodes.Add(copy)
+                   copy.Nodes.Add(New TreeNode)
+                   Assert.Equal(MenuNodes(0).Nodes.Count + 1, copy.Nodes.Count)
+                   Assert.Same(parent, copy.Parent)
+                   Assert.Equal(MenuNodes(0).ModuleOrTaskName, copy.ModuleOrTaskName)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MenuOpensEnabledTasksOnly()
         Ui.Run(Sub()
                    Assert.Null(Program.OpenFromMenu("HRRPT1"))
