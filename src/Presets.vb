@@ -178,8 +178,7 @@ Friend Class Presets
         End Property
 
         ''' <summary>
-        ''' The minimum length Parse accepts. ToString uses it only as the builder's starting
-        ''' capacity, so the text it builds is not padded out to this length.
+        ''' The minimum length Parse accepts; ToString pads the text it builds out to this length.
         ''' </summary>
         Const _SIZE As Integer = 61
         Public ReadOnly Property SIZE() As Integer Implements IPreset.SIZE
@@ -219,6 +218,8 @@ Friend Class Presets
             Dim aStringBuilder As New Text.StringBuilder(SIZE)
 
             aStringBuilder.Append(BooleanToHPYesNo(RetainPresets, False))
+            ' Two blanks, then the last two digits of FY, where Parse reads them.
+            aStringBuilder.Append(Space(2) & GetFixedLengthString(Right(FY, 2), 2, " "c, True))
             ' ReportTitle is forced to exactly 30 characters, filled with spaces. This keeps the
             ' fields after it at fixed positions whatever the title length.
             aStringBuilder.Append(GetFixedLengthString(ReportTitle, 30, " "c, True))
@@ -235,7 +236,7 @@ Friend Class Presets
             aStringBuilder.Append(BooleanToHPYesNo(AllDistricts, False))
             aStringBuilder.Append(GetFixedLengthString(Box2Limit, 6, "0"c, False))
 
-            Return aStringBuilder.ToString
+            Return aStringBuilder.ToString.PadRight(SIZE)
         End Function
 
         ''' <summary>
@@ -331,6 +332,7 @@ Friend Class Presets
             Dim aStringBuilder As New Text.StringBuilder(SIZE)
 
             aStringBuilder.Append(BooleanToHPYesNo(RetainPresets, False))
+            aStringBuilder.Append(Space(2) & GetFixedLengthString(Right(FY, 2), 2, " "c, True))
             aStringBuilder.Append(GetFixedLengthString(ReportTitle, 30, " "c, True))
             aStringBuilder.Append(GetFixedLengthString(Box137Limit, 6, "0"c, False))
             aStringBuilder.Append(GetFixedLengthString(BooleanToHPYesNo(IgnoreVendorsBelowLimit, False), 1, " "c, True))
@@ -341,7 +343,7 @@ Friend Class Presets
             aStringBuilder.Append(BooleanToHPYesNo(AllDistricts, False))
             aStringBuilder.Append(GetFixedLengthString(Box2Limit, 6, "0"c, False))
 
-            Return aStringBuilder.ToString
+            Return aStringBuilder.ToString.PadRight(SIZE)
         End Function
 
         ''' <summary>
@@ -427,6 +429,7 @@ Friend Class Presets
             Dim aStringBuilder As New Text.StringBuilder(SIZE)
 
             aStringBuilder.Append(BooleanToHPYesNo(RetainPresets, False))
+            aStringBuilder.Append(Space(2) & GetFixedLengthString(Right(FY, 2), 2, " "c, True))
             aStringBuilder.Append(GetFixedLengthString(ReportTitle, 30, " "c, True))
             aStringBuilder.Append(GetFixedLengthString(Box137Limit, 6, "0"c, False))
             aStringBuilder.Append(GetFixedLengthString(BooleanToHPYesNo(IgnoreVendorsBelowLimit, False), 1, " "c, True))
@@ -437,7 +440,7 @@ Friend Class Presets
             aStringBuilder.Append(BooleanToHPYesNo(AllDistricts, False))
             aStringBuilder.Append(GetFixedLengthString(Box2Limit, 6, "0"c, False))
 
-            Return aStringBuilder.ToString
+            Return aStringBuilder.ToString.PadRight(SIZE)
         End Function
 
         ''' <summary>
@@ -522,6 +525,7 @@ Friend Class Presets
             Dim aStringBuilder As New Text.StringBuilder(SIZE)
 
             aStringBuilder.Append(BooleanToHPYesNo(RetainPresets, False))
+            aStringBuilder.Append(Space(2) & GetFixedLengthString(Right(FY, 2), 2, " "c, True))
             aStringBuilder.Append(GetFixedLengthString(ReportTitle, 30, " "c, True))
             aStringBuilder.Append(GetFixedLengthString(Box137Limit, 6, "0"c, False))
             aStringBuilder.Append(GetFixedLengthString(BooleanToHPYesNo(IgnoreVendorsBelowLimit, False), 1, " "c, True))
@@ -532,7 +536,7 @@ Friend Class Presets
             aStringBuilder.Append(BooleanToHPYesNo(AllDistricts, False))
             aStringBuilder.Append(GetFixedLengthString(Box2Limit, 6, "0"c, False))
 
-            Return aStringBuilder.ToString
+            Return aStringBuilder.ToString.PadRight(SIZE)
         End Function
 
         ''' <summary>
@@ -617,6 +621,7 @@ Friend Class Presets
             Dim aStringBuilder As New Text.StringBuilder(SIZE)
 
             aStringBuilder.Append(BooleanToHPYesNo(RetainPresets, False))
+            aStringBuilder.Append(Space(2) & GetFixedLengthString(Right(FY, 2), 2, " "c, True))
             aStringBuilder.Append(GetFixedLengthString(ReportTitle, 30, " "c, True))
             aStringBuilder.Append(GetFixedLengthString(Box137Limit, 6, "0"c, False))
             aStringBuilder.Append(GetFixedLengthString(BooleanToHPYesNo(IgnoreVendorsBelowLimit, False), 1, " "c, True))
@@ -627,7 +632,7 @@ Friend Class Presets
             aStringBuilder.Append(BooleanToHPYesNo(AllDistricts, False))
             aStringBuilder.Append(GetFixedLengthString(Box2Limit, 6, "0"c, False))
 
-            Return aStringBuilder.ToString
+            Return aStringBuilder.ToString.PadRight(SIZE)
         End Function
 
         ''' <summary>
@@ -713,6 +718,7 @@ Friend Class Presets
             Dim aStringBuilder As New Text.StringBuilder(SIZE)
 
             aStringBuilder.Append(BooleanToHPYesNo(RetainPresets, False))
+            aStringBuilder.Append(Space(2) & GetFixedLengthString(Right(FY, 2), 2, " "c, True))
             aStringBuilder.Append(GetFixedLengthString(ReportTitle, 30, " "c, True))
             aStringBuilder.Append(GetFixedLengthString(Box137Limit, 6, "0"c, False))
             aStringBuilder.Append(GetFixedLengthString(BooleanToHPYesNo(IgnoreVendorsBelowLimit, False), 1, " "c, True))
@@ -723,7 +729,7 @@ Friend Class Presets
             aStringBuilder.Append(BooleanToHPYesNo(AllDistricts, False))
             aStringBuilder.Append(GetFixedLengthString(Box2Limit, 6, "0"c, False))
 
-            Return aStringBuilder.ToString
+            Return aStringBuilder.ToString.PadRight(SIZE)
         End Function
 
         ''' <summary>

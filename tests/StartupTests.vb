@@ -48,6 +48,26 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub SavedPresetsAreReadBackFromTheSettings()
+        Ui.Run(Sub()
+                   Program.EnsureStarted()
+                   Dim p = Presets.DefaultPresets.PCUPDT
+                   Try
+                       p.RetainPresets = True : p.FY = "27" : p.ReportTitle = "SAVED TITLE"
+                       Presets.DefaultPresets.SavePresets()
+                       Presets.DefaultPresets.ClearAllPresets()
+                       __SettingsReceived = False
+                       TELTANORStartup.GetSettings(TELTANORClass.UserName, "QPERSONNEL", "HRUTL", "GENERAL", Nothing, False, False)
+                       Ui.WaitFor(Function() __SettingsReceived)
+                       Assert.Equal({"Y", "27", "SAVED TITLE"}, {BooleanToHPYesNo(p.RetainPresets, False), p.FY, Trim(p.ReportTitle)})
+                   Finally
+                       AppServer.Reset()
+                       p.ParsePreset(QSSXDSProxy.SettingValue("GENERAL", p.ID, Nothing))
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MenuOpensEnabledTasksOnly()
         Ui.Run(Sub()
                    Assert.Null(Program.OpenFromMenu("HRRPT1"))
