@@ -56,6 +56,7 @@ Public Class StartupTests
                        p.RetainPresets = True : p.FY = "27" : p.ReportTitle = "SAVED TITLE"
                        Presets.DefaultPresets.SavePresets()
                        Presets.DefaultPresets.ClearAllPresets()
+                       TELTANORGlobal.RegisterXDSCallBack(_XDSCB)
                        __SettingsReceived = False
                        TELTANORStartup.GetSettings(TELTANORClass.UserName, "QPERSONNEL", "HRUTL", "GENERAL", Nothing, False, False)
                        Ui.WaitFor(Function() __SettingsReceived)
