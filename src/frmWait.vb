@@ -7,6 +7,7 @@ Partial Public Class frmWait
     ''' </summary>
     Private Shared _waitMessage As String = Nothing
     Private WithEvents BW As New System.ComponentModel.BackgroundWorker
+    Private _gifBox As PictureBox
 
     Public Shared Property WaitMessage() As String
         Get
@@ -22,10 +23,11 @@ Partial Public Class frmWait
     End Property
 
     ''' <summary>
-    ''' Closing is always cancelled and turned into a hide. The default instance is never disposed,
-    ''' so it can be shown again.
+    ''' A close by the user or the code is cancelled and turned into a hide, so the default instance
+    ''' is never disposed and can be shown again. An application exit or shutdown closes it.
     ''' </summary>
     Private Sub frmWait_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason <> CloseReason.UserClosing Then Return
         Me.Visible = False
         e.Cancel = True
     End Sub
@@ -48,9 +50,10 @@ Partial Public Class frmWait
         graphicspath1 = New GraphicsPath
         ' Style 1 is FontStyle.Bold and 14 is the em size. The text is centred in picMessage's
         ' client area.
-        graphicspath1.AddString(_waitMessage, Me.Font.FontFamily, 1, 14, Me.picMessage.ClientRectangle, StringFormat1)
+        graphicspath1.AddString(If(_waitMessage, ""), Me.Font.FontFamily, 1, 14, Me.picMessage.ClientRectangle, StringFormat1)
         Application.DoEvents()
         e.Graphics.FillPath(SolidBrush1, graphicspath1)
+        SolidBrush1.Dispose() : StringFormat1.Dispose() : graphicspath1.Dispose()
     End Sub
 
     Private Sub frmWait_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
@@ -68,13 +71,16 @@ Partial Public Class frmWait
         Dim P As New PictureBox
         P.Image = picIcon.Image
         P.Location = picIcon.Location
-        P.BringToFront()
         Controls.Add(P)
+        P.BringToFront()
+        ' The copy of the previous show goes, so the copies do not pile up.
+        If _gifBox IsNot Nothing Then _gifBox.Dispose()
+        _gifBox = P
     End Sub
     Private Sub frmWait_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
-        ' The worker starts again on every show. RunWorkerAsync throws if the previous run has not
-        ' completed.
-        If Me.Visible Then
+        ' The worker starts again on every show, unless the run of an earlier show has not
+        ' completed yet.
+        If Me.Visible AndAlso Not BW.IsBusy Then
             BW.RunWorkerAsync()
         End If
     End Sub

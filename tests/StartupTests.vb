@@ -69,6 +69,23 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub WaitWindowDrawsWithNoMessageAndShowsAgainAtOnce()
+        Ui.Run(Sub()
+                   Program.EnsureStarted()
+                   Dialogs.Start(Enumerable.Repeat(DialogResult.No, 9).ToArray)
+                   frmWait.WaitMessage = Nothing
+                   Dim frm As New frmWait
+                   frm.Show()
+                   frm.Hide()
+                   frm.Show()
+                   frm.picMessage.Refresh()
+                   Application.DoEvents()
+                   Assert.Empty(Dialogs.Shown)
+                   frm.Dispose()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MenuOpensEnabledTasksOnly()
         Ui.Run(Sub()
                    Assert.Null(Program.OpenFromMenu("HRRPT1"))
