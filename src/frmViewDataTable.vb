@@ -82,6 +82,7 @@ Public Class frmViewDataTable
          Me.Cursor = Cursors.WaitCursor
          grdMain.OutputGrid()
       Catch ex As Exception
+         MsgBox("The grid could not be output: " & ex.Message, MsgBoxStyle.Exclamation, _ScreenTitle)
       Finally
          Me.Cursor = Cursors.Default
       End Try
@@ -162,6 +163,7 @@ Public Class frmViewDataTable
                   Dim myGraphic As Graphics = Graphics.FromImage(MyBitMap)
                   myGraphic.Clear(Color.Plum)
                   myGraphic.DrawLine(MyPen, 0, 0, 1, 1)
+                  MyPen.Dispose() : myGraphic.Dispose()
                   MyBitMap.MakeTransparent(Color.Plum)
                   .SetCellValue(CComparison, Row, MyBitMap)
                End If
@@ -170,7 +172,7 @@ Public Class frmViewDataTable
 
          Next
       Catch ex As Exception
-
+         MsgBox("The data could not be loaded: " & ex.Message, MsgBoxStyle.Exclamation, _ScreenTitle)
       End Try
 
    End Sub
