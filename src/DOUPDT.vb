@@ -109,6 +109,7 @@ Public Class DOUPDT
             ' decides which one to remove.
             If _IsUpdating = True Then
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf UpdateDone
+                CloseProgress()
             Else
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessRequest
             End If
@@ -131,6 +132,8 @@ Public Class DOUPDT
         Dim strRecords() As String
 
         RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessRequest
+        RemoveHandler EntryPoint._SCB.NotifyErrorInfo, AddressOf HandleError
+        RemoveHandler EntryPoint._SCB.NotifyServerTimeout, AddressOf HandleTimeout
         EntryPoint._IsProcessing = True
 
         _IsSearching = False
@@ -151,6 +154,7 @@ Public Class DOUPDT
         Try
             If _IsUpdating = True Then
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf UpdateDone
+                CloseProgress()
             Else
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessRequest
             End If

@@ -196,6 +196,7 @@ Imports TELTANORSystem.Databases.PERPAY
                 RemoveHandler _SCB.NotifyReceiveComplete, AddressOf ProcessAllRecords
             ElseIf _IsUpdating = True Then
                 RemoveHandler _SCB.NotifyReceiveComplete, AddressOf UpdateDone
+                TELTANORGlobal.CloseProgress()
             ElseIf _IsDeleting Then
                 RemoveHandler _SCB.NotifyReceiveComplete, AddressOf DeleteDone
             Else
@@ -218,13 +219,15 @@ Imports TELTANORSystem.Databases.PERPAY
         _IsGettingAllRecords = False
         _IsUpdating = False
         _IsAdding = False
-        '//don't use _IsDeleting=False;
+        _IsDeleting = False
         _IsProcessing = False
         _mainForm.DisplayStatus("Server timed out")
     End Sub
     Protected Friend Sub ProcessRequest(ByVal sender As Object, ByRef MH As TELTANORSocketProxy.MessageHeaderNET, ByVal strInfo As String, ByVal ServerReqStatus As TELTANORSocketProxy.ServerRequestStatus)
         '//**this is called whenever the server returns search criteria**        
         RemoveHandler _SCB.NotifyReceiveComplete, AddressOf ProcessRequest
+        RemoveHandler _SCB.NotifyErrorInfo, AddressOf HandleError
+        RemoveHandler _SCB.NotifyServerTimeout, AddressOf HandleTimeout
         _IsProcessing = True
         _IsSearching = False
         '//based on the requestinfo(..receiveinfo as string) from server, parse data accordingly 
@@ -256,6 +259,7 @@ Imports TELTANORSystem.Databases.PERPAY
                 RemoveHandler _SCB.NotifyReceiveComplete, AddressOf ProcessAllRecords
             ElseIf _IsUpdating = True Then
                 RemoveHandler _SCB.NotifyReceiveComplete, AddressOf UpdateDone
+                TELTANORGlobal.CloseProgress()
             ElseIf _IsDeleting Then
                 RemoveHandler _SCB.NotifyReceiveComplete, AddressOf DeleteDone
             Else
@@ -277,7 +281,7 @@ Imports TELTANORSystem.Databases.PERPAY
         _IsGettingAllRecords = False
         _IsUpdating = False
         _IsAdding = False
-        'don't use _IsDeleting = False;
+        _IsDeleting = False
         _IsProcessing = False
         _mainForm.DisplayStatus("Error " & errnum.ToString() & " returned from server: " & errdesc)
 

@@ -102,6 +102,7 @@ Public Class PUUPDT
             ' after this unhooking.
             If _IsUpdating Then
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf UpdateDone
+                TELTANORGlobal.CloseProgress()
             Else
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessRequest
             End If
@@ -121,6 +122,8 @@ Public Class PUUPDT
     Protected Friend Sub ProcessRequest(ByVal sender As Object, ByRef MH As TELTANORSocketProxy.MessageHeaderNET, ByVal strInfo As String, ByVal ServerReqStatus As TELTANORSocketProxy.ServerRequestStatus)
         'Cancel 
         RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessRequest
+        RemoveHandler EntryPoint._SCB.NotifyErrorInfo, AddressOf HandleError
+        RemoveHandler EntryPoint._SCB.NotifyServerTimeout, AddressOf HandleTimeout
         'Processing is complete so we can receive notifications - as of 2/19/06
         EntryPoint._IsProcessing = True
         _IsSearching = False
@@ -145,6 +148,7 @@ Public Class PUUPDT
         Try
             If _IsUpdating Then
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf UpdateDone
+                TELTANORGlobal.CloseProgress()
             Else
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessRequest
             End If
@@ -282,6 +286,7 @@ Public Class TaxFileInfo
     Protected Friend Shared Sub ProcessFileInfoRetrieval(ByVal sender As Object, ByRef MH As TELTANORSocketProxy.MessageHeaderNET, ByVal strInfo As String, ByVal ServerReqStatus As TELTANORSocketProxy.ServerRequestStatus)
         'Cancel 
         RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessFileInfoRetrieval
+        RemoveHandler EntryPoint._SCB.NotifyServerTimeout, AddressOf HandleTimeout
         EntryPoint._IsProcessing = True
         _IsFinding = False
         'Copy the data from the SCB into the object

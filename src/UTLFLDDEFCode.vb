@@ -118,6 +118,7 @@ Option Explicit On
             ' it is cleared below.
             If _IsUpdating Then
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf UpdateDone
+                TELTANORSystem.TELTANORNetBase.TELTANORGlobal.CloseProgress()
             Else
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessRequest
             End If
@@ -147,6 +148,8 @@ Option Explicit On
         Dim rs() As String
 
         RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessRequest
+        RemoveHandler EntryPoint._SCB.NotifyErrorInfo, AddressOf HandleError
+        RemoveHandler EntryPoint._SCB.NotifyServerTimeout, AddressOf HandleTimeout
 
         EntryPoint._IsProcessing = True
 
@@ -178,6 +181,7 @@ Option Explicit On
             ' before it is cleared.
             If _IsUpdating Then
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf UpdateDone
+                TELTANORSystem.TELTANORNetBase.TELTANORGlobal.CloseProgress()
             Else
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessRequest
             End If
@@ -371,6 +375,7 @@ End Class
         Try
             If _IsUpdating Then
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf UpdateDone
+                TELTANORSystem.TELTANORNetBase.TELTANORGlobal.CloseProgress()
             Else
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessRequest
             End If
@@ -398,6 +403,8 @@ End Class
         Dim rs() As String
 
         RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessRequest
+        RemoveHandler EntryPoint._SCB.NotifyErrorInfo, AddressOf HandleError
+        RemoveHandler EntryPoint._SCB.NotifyServerTimeout, AddressOf HandleTimeout
 
         EntryPoint._IsProcessing = True
 
@@ -426,6 +433,7 @@ End Class
         Try
             If _IsUpdating Then
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf UpdateDone
+                TELTANORSystem.TELTANORNetBase.TELTANORGlobal.CloseProgress()
             Else
                 RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf ProcessRequest
             End If

@@ -202,7 +202,7 @@ Public Class frmPCUPDT
                 ' layout.
                 For rPosition = 0 To grdMain.RowCount - 1
                     Dim tmpDis As String = Mid(CType(grdMain.GetCellValue(0, rPosition), String), 1, 2)
-                    Dim tmpPayName1 As String = CType(grdMain.GetCellValue(1, rPosition), String).PadRight(6, " ")
+                    Dim tmpPayName1 As String = Convert.ToString(grdMain.GetCellValue(1, rPosition)).PadRight(6, " ")
                     Dim tmpDate1S As String = ""
                     Try
                         tmpDate1S = CType(grdMain.GetCellValue(2, rPosition), String)
@@ -217,7 +217,7 @@ Public Class frmPCUPDT
                     Catch ex As Exception
 
                     End Try
-                    Dim tmpPayName2 As String = CType(grdMain.GetCellValue(3, rPosition), String).PadRight(6, " ")
+                    Dim tmpPayName2 As String = Convert.ToString(grdMain.GetCellValue(3, rPosition)).PadRight(6, " ")
                     Dim tmpDate2S As String = ""
                     Try
                         tmpDate2S = CType(grdMain.GetCellValue(4, rPosition), String)
@@ -230,7 +230,7 @@ Public Class frmPCUPDT
                     Catch ex As Exception
 
                     End Try
-                    Dim tmpPayName3 As String = CType(grdMain.GetCellValue(5, rPosition), String).PadRight(6, " ")
+                    Dim tmpPayName3 As String = Convert.ToString(grdMain.GetCellValue(5, rPosition)).PadRight(6, " ")
                     Dim tmpDate3S As String = ""
                     Try
                         tmpDate3S = CType(grdMain.GetCellValue(6, rPosition), String)
@@ -356,7 +356,7 @@ Public Class frmPCUPDT
             ' grid is rebuilt.
             For rPosition = 0 To grdMain.RowCount - 1
                 Dim tmpDis As String = Mid(CType(grdMain.GetCellValue(0, rPosition), String), 1, 2)
-                Dim tmpPayName1 As String = CType(grdMain.GetCellValue(1, rPosition), String).PadRight(6, " ")
+                Dim tmpPayName1 As String = Convert.ToString(grdMain.GetCellValue(1, rPosition)).PadRight(6, " ")
                 Dim tmpDate1S As String = ""
                 Try
                     tmpDate1S = CType(grdMain.GetCellValue(2, rPosition), String)
@@ -369,7 +369,7 @@ Public Class frmPCUPDT
                 Catch ex As Exception
 
                 End Try
-                Dim tmpPayName2 As String = CType(grdMain.GetCellValue(3, rPosition), String).PadRight(6, " ")
+                Dim tmpPayName2 As String = Convert.ToString(grdMain.GetCellValue(3, rPosition)).PadRight(6, " ")
                 Dim tmpDate2S As String = ""
                 Try
                     tmpDate2S = CType(grdMain.GetCellValue(4, rPosition), String)
@@ -382,7 +382,7 @@ Public Class frmPCUPDT
                 Catch ex As Exception
 
                 End Try
-                Dim tmpPayName3 As String = CType(grdMain.GetCellValue(5, rPosition), String).PadRight(6, " ")
+                Dim tmpPayName3 As String = Convert.ToString(grdMain.GetCellValue(5, rPosition)).PadRight(6, " ")
                 Dim tmpDate3S As String = ""
                 Try
                     tmpDate3S = CType(grdMain.GetCellValue(6, rPosition), String)
@@ -783,7 +783,9 @@ Public Class frmPCUPDT
             ' The direction comes from the button's Name: any name containing "DOWN" steps back.
             ' Renaming the buttons changes how they behave.
             Dim action As String = CType(sender, Button).Name.ToUpper()
-            Dim tempValue As Integer = Convert.ToInt16(txtFY.Text)
+            ' Val reads only the leading digits ("2Y" gives 2, "AB" gives 0), so a pasted value that
+            ' is not a year does not throw.
+            Dim tempValue As Integer = CInt(Val(txtFY.Text))
 
             ' Years wrap within 00–99: stepping down from "00" gives "99", and stepping up from
             ' "99" gives "00".
@@ -884,10 +886,10 @@ Public Class frmPCUPDT
             Dim rPosition As Integer
 
             ' Same grid-to-record copy as in Refresh and Set Defaults. Dates that cannot be parsed
-            ' are saved as ZERO_DATE.
+            ' are saved as ZERO_DATE, and a pay name cell left unset reads as a blank name.
             For rPosition = 0 To grdMain.RowCount - 1
                 Dim tmpDis As String = Mid(CType(grdMain.GetCellValue(0, rPosition), String), 1, 2)
-                Dim tmpPayName1 As String = CType(grdMain.GetCellValue(1, rPosition), String).PadRight(6, " ")
+                Dim tmpPayName1 As String = Convert.ToString(grdMain.GetCellValue(1, rPosition)).PadRight(6, " ")
                 Dim tmpDate1S As String = ""
                 Try
                     tmpDate1S = CType(grdMain.GetCellValue(2, rPosition), String)
@@ -900,7 +902,7 @@ Public Class frmPCUPDT
                 Catch ex As Exception
 
                 End Try
-                Dim tmpPayName2 As String = CType(grdMain.GetCellValue(3, rPosition), String).PadRight(6, " ")
+                Dim tmpPayName2 As String = Convert.ToString(grdMain.GetCellValue(3, rPosition)).PadRight(6, " ")
                 Dim tmpDate2S As String = ""
                 Try
                     tmpDate2S = CType(grdMain.GetCellValue(4, rPosition), String)
@@ -913,7 +915,7 @@ Public Class frmPCUPDT
                 Catch ex As Exception
 
                 End Try
-                Dim tmpPayName3 As String = CType(grdMain.GetCellValue(5, rPosition), String).PadRight(6, " ")
+                Dim tmpPayName3 As String = Convert.ToString(grdMain.GetCellValue(5, rPosition)).PadRight(6, " ")
                 Dim tmpDate3S As String = ""
                 Try
                     tmpDate3S = CType(grdMain.GetCellValue(6, rPosition), String)
@@ -1396,15 +1398,18 @@ Public Class frmPCUPDT
 
     ''' <summary>
     ''' __XDSBusy keeps master-file requests from running at the same time. This waits for any other
-    ''' request to finish, claims the flag, waits for its own callback, then releases the flag.
+    ''' request to finish, claims the flag, waits for its own callback, then releases the flag. The
+    ''' wait and the claim run under one lock, so two loads cannot both find the flag clear.
     ''' </summary>
     Private Sub bgrLongProcess_DoWork(ByVal sender As Object,
                                       ByVal e As System.ComponentModel.DoWorkEventArgs) _
                                    Handles _InternalBackgroundWorker.DoWork
-        While __XDSBusy
-            Application.DoEvents()
-        End While
-        __XDSBusy = True
+        SyncLock GetType(frmPCUPDT)
+            While __XDSBusy
+                Application.DoEvents()
+            End While
+            __XDSBusy = True
+        End SyncLock
 
         _BackgroundMFReceived = False
         BackgroundMasterFiles()

@@ -8,6 +8,21 @@ Public Class OPUPDTTests
         Return AppServer.Table("PROG_OPTION").FirstOrDefault(Function(r) r.StartsWith(name.PadRight(8)))
     End Function
 
+    ''' <summary>Runs the action; if it is still running after 5 seconds, ends the delete's wait and says so.</summary>
+    Private Shared Function Hangs(action As Action) As Boolean
+        Dim hung As Boolean = False
+        Dim watchdog As New System.Windows.Forms.Timer With {.Interval = 5000}
+        AddHandler watchdog.Tick, Sub()
+                                      watchdog.Stop()
+                                      hung = True
+                                      GetType(OPUPDT).GetField("_IsDeleting", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, False)
+                                  End Sub
+        watchdog.Start()
+        action()
+        watchdog.Dispose()
+        Return hung
+    End Function
+
     <Fact>
     Public Sub OpenListsTheNamesExceptTheHiddenOnes()
         Ui.Run(Sub()
@@ -88,6 +103,24 @@ Public Class OPUPDTTests
                    Assert.Equal("00NOPE", frm.cboProgName.Text)
                    frm.tsbSave.PerformClick()
                    Assert.NotNull(Row("00NOPE"))
+                   frm.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteUnansweredOrInErrorLeavesTheScreenUsable()
+        Ui.Run(Sub()
+                   Dim frm = Open()
+                   Dialogs.Start(DialogResult.OK, DialogResult.OK)
+                   For Each arm As Action In {Sub() SilentServer.Arm(), Sub() SilentServer.Arm(12, "Lost connection")}
+                       frm.cboProgName.Text = "00CHECKS"
+                       arm()
+                       Assert.False(Hangs(Sub() frm.tsbDelete.PerformClick()))
+                       Assert.True(frm.tsMain.Enabled AndAlso frm.cboProgName.Enabled)
+                   Next
+                   frm.cboProgName.Text = "07ADD"
+                   frm.tsbSave.PerformClick()
+                   Assert.Equal("Program Option was successfully added.", frm.lblStatus.Text)
                    frm.Close()
                End Sub)
     End Sub

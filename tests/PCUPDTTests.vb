@@ -12,6 +12,16 @@ Public Class PCUPDTTests
         Return AppServer.Table("PROG_OPTION").FirstOrDefault(Function(r) r.StartsWith(key))
     End Function
 
+    ''' <summary>Opens the screen with district 01's second pay name not in FY 26's list, so its cell is left unset.</summary>
+    Private Shared Function OpenWithAnOldPayName() As frmPCUPDT
+        Open().Close()
+        Dim rows = AppServer.Table("PROG_OPTION")
+        rows(rows.FindIndex(Function(r) r.StartsWith("0126PCTL"))) = "0126PCTLREG01 07152025OLD01 07312025".PadRight(58)
+        Dim frm = CType(Program.OpenFromMenu("PCUPDT"), frmPCUPDT)
+        Assert.Null(frm.grdMain.GetCellValue(3, 0))
+        Return frm
+    End Function
+
     ''' <summary>Picks the district in the Add District dialog when it shows.</summary>
     Private Shared Sub AnswerDistrictDialog(district As String)
         Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
@@ -147,6 +157,47 @@ Public Class PCUPDTTests
                    Assert.StartsWith("You have unsaved changes", Dialogs.Shown.Single)
                    Assert.True(frm.IsDisposed)
                    Assert.Equal(before, AppServer.Table("PROG_OPTION"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveWithAPayNameNotInTheYearsList()
+        Ui.Run(Sub()
+                   Dim frm = OpenWithAnOldPayName()
+                   frm.grdMain.SetCellValue(1, 2, "BONUS ")
+                   Assert.True(frm.SaveData())
+                   Assert.True(frm.Enabled)
+                   Assert.StartsWith("0726PCTLBONUS 09302025", Pctl("0726PCTL"))
+                   frm.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SetDefaultsWithAPayNameNotInTheYearsList()
+        Ui.Run(Sub()
+                   Dim frm = OpenWithAnOldPayName()
+                   frm.cboDefault3.SelectedValue = "BONUS "
+                   frm.dtpDate3.DateOnScreen = #10/1/2025#
+                   frm.btnDefaults.PerformClick()
+                   Assert.True(frm.Enabled)
+                   Assert.All(Column(frm, 5), Sub(v) Assert.Equal("BONUS ", v))
+                   frm.CloseForm()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AFiscalArrowAfterAPasteThatIsNotAYear()
+        Ui.Run(Sub()
+                   Dim frm = Open()
+                   ' As a paste leaves it: the box's digit filter sees typed keys only.
+                   frm.txtFY.Text = "2Y"
+                   frm.btnFiscalUp.PerformClick()
+                   Assert.Equal("03", frm.txtFY.Text)
+                   Assert.Equal(0, frm.grdMain.RowCount)
+                   frm.btnFiscalDown.PerformClick()
+                   frm.btnFiscalDown.PerformClick()
+                   Assert.Equal("01", frm.txtFY.Text)
+                   frm.Close()
                End Sub)
     End Sub
 

@@ -19,6 +19,33 @@ Public Class ScreenTests
                End Sub)
     End Sub
 
+    ''' <summary>The handlers on the callback's timeout and error events, by object (by class when shared).</summary>
+    Private Shared Function TimeoutAndErrorListeners() As List(Of Object)
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Return {"NotifyServerTimeoutEvent", "NotifyErrorInfoEvent"}.
+            Select(Function(n) CType(GetType(MySocketCallBack).GetField(n, flags).GetValue(_SCB), [Delegate])).
+            Where(Function(d) d IsNot Nothing).SelectMany(Function(d) d.GetInvocationList).
+            Select(Function(d) If(d.Target, CObj(d.Method.DeclaringType))).ToList
+    End Function
+
+    <Fact>
+    Public Sub AnsweredSearchesLeaveNoTimeoutOrErrorHandlerBehind()
+        Ui.Run(Sub()
+                   Program.EnsureStarted()
+                   _PUUPDT.GetRecord(_MySocketProxy)
+                   Ui.WaitFor(Function() Not _PUUPDT.IsSearching)
+                   _PSCUPD.GetRecord(_MySocketProxy)
+                   Ui.WaitFor(Function() Not _PSCUPD.IsSearching)
+                   _PFUPDT.GetRecord(_MySocketProxy)
+                   Ui.WaitFor(Function() Not _PFUPDT.IsSearching)
+                   TaxFileInfo.RetrieveAll(_MySocketProxy)
+                   Dim left = TimeoutAndErrorListeners()
+                   For Each searcher As Object In {_PUUPDT, _PSCUPD, _PFUPDT, GetType(TaxFileInfo)}
+                       Assert.DoesNotContain(searcher, left)
+                   Next
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub EveryScreenOpensFromTheCommandLine()
         Ui.Run(Sub()
