@@ -113,10 +113,9 @@ Imports TELTANORSystem.Databases.PERPAY
         'Parse array A into as many entries as necessary
         For k = LBound(A) To UBound(A) 'loop through incoming array
             j = 1
-            ' CInt rounds half to even. With L = 100, a 250-character string gives 2 records and
-            ' drops the last 50 characters, while a 350-character string gives 4 records, the last
-            ' one 50 characters long. B stays Nothing when no string reaches L / 2 characters.
-            For m As Integer = 0 To CInt(A(k).Length / L) - 1
+            ' Whole records only: with L = 100, a 350-character string gives 3 records, and the
+            ' last 50 characters are not a record. B stays Nothing when no string reaches L.
+            For m As Integer = 0 To A(k).Length \ L - 1
                 i += 1
                 ReDim Preserve B(i - 1) 'don't worry, just do it
 
