@@ -1347,13 +1347,20 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
         AddHandler _SCB.NotifyProcessCommand, AddressOf ProcessGetPayrollCodeInfo   'Connects ProcessGetPayrollCodeInfo to NotifyProcessCommand
         AddHandler _SCB.NotifyServerTimeout, AddressOf HandleTimeout   'Connects HandleTimeout to NotifyServerTimeout
 
-        _MySocket = _MySocketProxy
-        _MySocket.TaskInfo = New ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-        _MySocket.CommandInfo = New ServerCommandInfo(_MySocket.TaskInfo, "08", "01", "00", "N", strInfo)
-        _MySocket.SendCommand(_MySocket.TaskInfo, _MySocket.CommandInfo)
+        Try
+            _MySocket = _MySocketProxy
+            _MySocket.TaskInfo = New ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
+            _MySocket.CommandInfo = New ServerCommandInfo(_MySocket.TaskInfo, "08", "01", "00", "N", strInfo)
+            _MySocket.SendCommand(_MySocket.TaskInfo, _MySocket.CommandInfo)
+        Catch ex As Exception
+            ' No reply comes for a command that could not be sent, so the flag is cleared here
+            ' and the handlers are removed below.
+            _DBErrorMessage = ex.Message
+            _IsProcessing = False
+        End Try
 
-        ' _IsProcessing is cleared only by a closing status in ProcessGetPayrollCodeInfo or by
-        ' HandleTimeout. Until then this loop keeps pumping messages.
+        ' _IsProcessing is cleared only by a closing status in ProcessGetPayrollCodeInfo, by
+        ' HandleTimeout or by a failed send. Until then this loop keeps pumping messages.
         Do While _IsProcessing
             Application.DoEvents()
         Loop
@@ -1440,10 +1447,17 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
         AddHandler _SCB.NotifyProcessCommand, AddressOf ProcessSaveBonusCodeInfo   'Connects ProcessSaveBonusCodeInfo to NotifyProcessCommand
         AddHandler _SCB.NotifyServerTimeout, AddressOf HandleTimeout   'Connects HandleTimeout to NotifyServerTimeout
 
-        _MySocket = _MySocketProxy
-        _MySocket.TaskInfo = New ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-        _MySocket.CommandInfo = New ServerCommandInfo(_MySocket.TaskInfo, "08", "03", "00", "N", strInfo)
-        _MySocket.SendCommand(_MySocket.TaskInfo, _MySocket.CommandInfo)
+        Try
+            _MySocket = _MySocketProxy
+            _MySocket.TaskInfo = New ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
+            _MySocket.CommandInfo = New ServerCommandInfo(_MySocket.TaskInfo, "08", "03", "00", "N", strInfo)
+            _MySocket.SendCommand(_MySocket.TaskInfo, _MySocket.CommandInfo)
+        Catch ex As Exception
+            ' No reply comes for a command that could not be sent, so the flag is cleared here
+            ' and the handlers are removed below.
+            _DBErrorMessage = ex.Message
+            _IsProcessing = False
+        End Try
 
         Do While _IsProcessing
             Application.DoEvents()

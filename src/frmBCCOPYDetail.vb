@@ -884,7 +884,7 @@ Public Class frmBCCOPYDetail
             System.Windows.Forms.Application.DoEvents()
         End While
         ' The wait above lets any request already in flight finish first. The flag is then held
-        ' until ProcessGetBonusCodeInfo or HandleTimeout clears it.
+        ' until ProcessGetBonusCodeInfo, HandleTimeout or a failed send clears it.
         _IsProcessing = True
 
         With _SCB
@@ -900,20 +900,27 @@ Public Class frmBCCOPYDetail
             AddHandler .NotifyServerTimeout, AddressOf HandleTimeout
         End With
 
-        _MySocket = _MySocketProxy
+        Try
+            _MySocket = _MySocketProxy
 
-        _MySocket.TaskInfo = New ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-        Dim cmdInfo As New ServerCommandInfo(_MySocket.TaskInfo,
-                                             "08",
-                                             "02",
-                                             "00",
-                                             "N",
-                                             SendString)
+            _MySocket.TaskInfo = New ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
+            Dim cmdInfo As New ServerCommandInfo(_MySocket.TaskInfo,
+                                                 "08",
+                                                 "02",
+                                                 "00",
+                                                 "N",
+                                                 SendString)
 
-        With _MySocket
-            .CommandInfo = cmdInfo
-            .SendCommand(.TaskInfo, .CommandInfo)
-        End With
+            With _MySocket
+                .CommandInfo = cmdInfo
+                .SendCommand(.TaskInfo, .CommandInfo)
+            End With
+        Catch ex As Exception
+            ' No reply comes for a command that could not be sent, so the flag is cleared here
+            ' and the handlers are removed below.
+            _DBErrorMessage = ex.Message
+            _IsProcessing = False
+        End Try
 
         ' DoEvents keeps the form responsive while waiting for the reply, so other handlers can
         ' run in the meantime. The WaitCursor checks in the click handlers are what keep them from

@@ -1726,17 +1726,24 @@ Public Class frmPBCOPY
         AddHandler EntryPoint._SCB.NotifyProcessCommand, AddressOf ProcessGetBonusCodeInfo
         AddHandler EntryPoint._SCB.NotifyServerTimeout, AddressOf HandleTimeout
 
-        _MySocket = EntryPoint._MySocketProxy
-        _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-        Dim CommandInfo As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "01", "00", "N", sTranString)
-        With _MySocket
-            .CommandInfo = CommandInfo
-            .SendCommand(.TaskInfo, .CommandInfo)
-        End With
+        Try
+            _MySocket = EntryPoint._MySocketProxy
+            _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
+            Dim CommandInfo As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "01", "00", "N", sTranString)
+            With _MySocket
+                .CommandInfo = CommandInfo
+                .SendCommand(.TaskInfo, .CommandInfo)
+            End With
+        Catch ex As Exception
+            ' No reply comes for a command that could not be sent, so the flag is cleared here
+            ' and the handlers are unhooked below.
+            _DBErrorMessage = ex.Message
+            EntryPoint._IsProcessing = False
+        End Try
 
         ' The reply comes back through ProcessGetBonusCodeInfo, which clears the flag on status
-        ' 03, 04 or any other unknown status; HandleTimeout also clears it. This loop does not
-        ' return until one of those runs.
+        ' 03, 04 or any other unknown status; HandleTimeout and a failed send also clear it. This
+        ' loop does not return until one of those runs.
         While EntryPoint._IsProcessing = True
             Application.DoEvents()
         End While
@@ -1856,13 +1863,20 @@ Public Class frmPBCOPY
         AddHandler EntryPoint._SCB.NotifyProcessCommand, AddressOf ProcessSaveBonusCodeInfo
         AddHandler EntryPoint._SCB.NotifyServerTimeout, AddressOf HandleTimeout
 
-        _MySocket = EntryPoint._MySocketProxy
-        _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-        Dim CommandInfo As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "03", "00", "N", sTranString)
-        With _MySocket
-            .CommandInfo = CommandInfo
-            .SendCommand(.TaskInfo, .CommandInfo)
-        End With
+        Try
+            _MySocket = EntryPoint._MySocketProxy
+            _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
+            Dim CommandInfo As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "03", "00", "N", sTranString)
+            With _MySocket
+                .CommandInfo = CommandInfo
+                .SendCommand(.TaskInfo, .CommandInfo)
+            End With
+        Catch ex As Exception
+            ' No reply comes for a command that could not be sent, so the flag is cleared here
+            ' and the handlers are unhooked below.
+            _DBErrorMessage = ex.Message
+            EntryPoint._IsProcessing = False
+        End Try
 
         While EntryPoint._IsProcessing = True
             Application.DoEvents()

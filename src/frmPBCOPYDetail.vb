@@ -1084,8 +1084,8 @@ Public Class frmPBCOPYDetail
 
     ''' <summary>
     ''' Sends the request over the shared socket and blocks, pumping messages, until the reply
-    ''' handler or HandleTimeout clears EntryPoint._IsProcessing. It returns _DBErrorSuccess as the
-    ''' handler left it.
+    ''' handler, HandleTimeout or a failed send clears EntryPoint._IsProcessing. It returns
+    ''' _DBErrorSuccess as the handler left it.
     ''' </summary>
     Friend Function GetBonusCodeInfo(ByVal Buffer As BonusCodeInfoBuffer) As Boolean
         '*** Get the transaction records for this info
@@ -1105,7 +1105,7 @@ Public Class frmPBCOPYDetail
         Loop
 
         ' The flag is set before the handlers are attached and the command is sent. It is cleared
-        ' only by the reply handler or by HandleTimeout.
+        ' only by the reply handler, by HandleTimeout or when the send fails.
         EntryPoint._IsProcessing = True
 
         '*** Set up the Socket Call Back
@@ -1121,16 +1121,24 @@ Public Class frmPBCOPYDetail
         End With
 
         '*** Send the transaction
-        _MySocket = EntryPoint._MySocketProxy
-        _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-        Dim MyCommand As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "02", "00", "N", strInfo)
+        Try
+            _MySocket = EntryPoint._MySocketProxy
+            _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
+            Dim MyCommand As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "02", "00", "N", strInfo)
 
-        With _MySocket
-            .CommandInfo = MyCommand
-            .SendCommand(.TaskInfo, .CommandInfo)
-        End With
+            With _MySocket
+                .CommandInfo = MyCommand
+                .SendCommand(.TaskInfo, .CommandInfo)
+            End With
+        Catch ex As Exception
+            ' No reply comes for a command that could not be sent, so the flag is cleared here
+            ' and the handlers are removed below.
+            _DBErrorMessage = ex.Message
+            EntryPoint._IsProcessing = False
+        End Try
 
-        ' Returns only after ProcessGetBonusCodeInfo or HandleTimeout has cleared the flag.
+        ' Returns only after ProcessGetBonusCodeInfo, HandleTimeout or a failed send has cleared
+        ' the flag.
         Do While EntryPoint._IsProcessing
             System.Windows.Forms.Application.DoEvents()
         Loop
@@ -1749,8 +1757,8 @@ Public Class frmPBCOPYDetail
             System.Windows.Forms.Application.DoEvents()
         Loop
 
-        ' The flag is set before sending, and only ProcessCallForBusinessRules or HandleTimeout
-        ' clears it.
+        ' The flag is set before sending, and only ProcessCallForBusinessRules, HandleTimeout or
+        ' a failed send clears it.
         EntryPoint._IsProcessing = True
 
         '*** Set up the Socket Call Back
@@ -1763,16 +1771,23 @@ Public Class frmPBCOPYDetail
         End With
 
         '*** Send the transaction
-        _MySocket = EntryPoint._MySocketProxy
-        _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("HRE", "HRMFMNT", "GENERAL")
-        Dim MyCommand As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "15", "01", "00", "N", "PB  001")
+        Try
+            _MySocket = EntryPoint._MySocketProxy
+            _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("HRE", "HRMFMNT", "GENERAL")
+            Dim MyCommand As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "15", "01", "00", "N", "PB  001")
 
-        With _MySocket
-            .CommandInfo = MyCommand
-            .SendCommand(.TaskInfo, .CommandInfo)
-        End With
+            With _MySocket
+                .CommandInfo = MyCommand
+                .SendCommand(.TaskInfo, .CommandInfo)
+            End With
+        Catch ex As Exception
+            ' No reply comes for a command that could not be sent, so the flag is cleared here
+            ' and the handlers are removed below.
+            _DBErrorMessage = ex.Message
+            EntryPoint._IsProcessing = False
+        End Try
 
-        ' Returns only after the reply handler or HandleTimeout has cleared the flag.
+        ' Returns only after the reply handler, HandleTimeout or a failed send has cleared the flag.
         Do While EntryPoint._IsProcessing
             System.Windows.Forms.Application.DoEvents()
         Loop

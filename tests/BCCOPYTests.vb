@@ -191,4 +191,28 @@ Public Class BCCOPYTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ASendThatThrowsLeavesTheSocketFreeForLaterRequests()
+        Ui.Run(Sub()
+                   Dim frm As frmBCCOPY = Program.OpenFresh("BCCOPY")
+                   Press(frm, "btnAddSingle_Click")
+                   SetOption(frm, 0, "M")
+                   frm.txtFrom.Text = "1" : frm.txtTo.Text = "2"
+                   Dim proxy = _MySocketProxy
+                   Try
+                       _MySocketProxy = Nothing
+                       Press(frm, "btnAddRange_Click")
+                       Assert.False(_IsProcessing)
+                       Press(frm, "tsbSave_Click")
+                       Assert.False(_IsProcessing)
+                       ClickLookup(frm, 9, 0, Sub(f) Assert.False(_IsProcessing))
+                   Finally
+                       _MySocketProxy = proxy
+                   End Try
+                   Press(frm, "btnAddRange_Click")
+                   Assert.Equal({"007|4|2|2|M", "001|3|3|2|", "002|2|0|0|"}, Rows(frm))
+                   frm.Close()
+               End Sub)
+    End Sub
+
 End Class

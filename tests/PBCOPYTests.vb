@@ -80,4 +80,30 @@ Public Class PBCOPYTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ASendThatThrowsLeavesTheSocketFreeForLaterRequests()
+        Ui.Run(Sub()
+                   Dim frm As frmPBCOPY = Program.OpenFresh("PBCOPY")
+                   Press(frm, "btnAddSingle_Click")
+                   SetOption(frm, 0, "M")
+                   frm.txtFrom.Text = "1" : frm.txtTo.Text = "2"
+                   Dim proxy = EntryPoint._MySocketProxy
+                   Try
+                       ' The socket is down: every send throws.
+                       EntryPoint._MySocketProxy = Nothing
+                       Press(frm, "btnAddRange_Click")
+                       Assert.False(EntryPoint._IsProcessing)
+                       Press(frm, "tsbSave_Click")
+                       Assert.False(EntryPoint._IsProcessing)
+                       ' The detail loads its business rules, then its codes.
+                       ClickLookup(frm, 9, 0, Sub(f) Assert.False(EntryPoint._IsProcessing))
+                   Finally
+                       EntryPoint._MySocketProxy = proxy
+                   End Try
+                   Press(frm, "btnAddRange_Click")
+                   Assert.Equal({"007|3|2|2|M", "001|3|2|2|", "002|1|0|0|"}, Rows(frm))
+                   frm.Close()
+               End Sub)
+    End Sub
+
 End Class
