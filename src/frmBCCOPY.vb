@@ -831,8 +831,9 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
     End Sub
 
     ''' <summary>
-    ''' Rebuilds the grid from fresh server counts for the districts currently listed. All rows are
-    ''' removed and re-created, so every option returns to "No copy".
+    ''' Rebuilds the grid from fresh server counts for the districts currently listed. On success all
+    ''' rows are removed and re-created, so every option returns to "No copy"; a failed reread leaves
+    ''' the grid as it was.
     ''' </summary>
     Private Sub RereadAllRecords()
         Try
@@ -852,7 +853,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             End With
             GetPayrollCodeInfo(LoadRec)
             Try
-                _GridData_DataTable.Clear()
+                If _DBErrorSuccess Then _GridData_DataTable.Clear()
             Catch ex As Exception
             End Try
 
@@ -908,6 +909,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
 
             Dim Lookup As New frmBCCOPYDetail(_ScreenTitle, Dist, FromFY, ToFY, Overlapping)
             Lookup.ShowDialog(Me)
+            Lookup.Dispose()
         Catch ex As Exception
         End Try
     End Sub

@@ -217,7 +217,9 @@ Public Class frmBCCOPYDetail
                 ' The dialog is modal. The form keeps its WaitCursor until the dialog closes, so
                 ' the other handlers here ignore input in the meantime.
                 objAccountView.ShowDialog(Me)
+                objAccountView.Dispose()
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, _ScreenTitle)
             Finally
                 Me.Cursor = Cursors.Default
             End Try
@@ -252,7 +254,9 @@ Public Class frmBCCOPYDetail
                                                            _BonusCode_DataTable,
                                                            pBonusCode)
                 objAccountView.ShowDialog(Me)
+                objAccountView.Dispose()
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, _ScreenTitle)
             Finally
                 Me.Cursor = Cursors.Default
             End Try
@@ -350,9 +354,9 @@ Public Class frmBCCOPYDetail
             pBuffer.ToFY = _ToFY
             pBuffer.Overlapping = _Overlap
 
-            ' The return value is not checked. On failure or timeout the table has no rows and the
-            ' loop below adds nothing.
-            GetBonusCodeInfo(pBuffer)
+            ' On failure or timeout the table has no rows and the loop below adds nothing; the
+            ' server's text or the timeout is shown.
+            If Not GetBonusCodeInfo(pBuffer) AndAlso _DBErrorMessage <> "" Then MsgBox(_DBErrorMessage, MsgBoxStyle.OkOnly, _ScreenTitle)
 
             grdMain.ClearGrid()
 
@@ -967,9 +971,10 @@ Public Class frmBCCOPYDetail
             Dim temp() As String = _SCB.Records
             ' An empty first slot means the server returned no records. The flag is cleared so the
             ' wait ends, and _DBErrorSuccess stays False, so the call reports failure and the grid
-            ' stays empty.
+            ' stays empty. A failure reply keeps the server's text as the error message.
             If temp(LBound(temp)) Is Nothing Then
                 'No records were returned
+                If MH.strStatus <> "03" Then _DBErrorMessage = strInfo
                 _IsProcessing = False
                 Exit Sub
             Else
@@ -1102,6 +1107,7 @@ Public Class frmBCCOPYDetail
         End Try
         ' Clearing the flag ends the wait loop in GetBonusCodeInfo. _DBErrorSuccess stays False,
         ' so the call returns failure and no rows are loaded.
+        _DBErrorMessage = "Server timed out"
         _IsProcessing = False
         Try
             CloseProgress()

@@ -1158,9 +1158,9 @@ Public Class frmPBCOPY
             GetBonusCodeInfo(dtb)
 
             Try
-                ' The table is cleared before the success check, so a failed reread leaves the
-                ' grid empty. A successful reread rebuilds every row with the option reset to "".
-                _GridData_DataTable.Clear()
+                ' The table is cleared only after a successful reread, which rebuilds every row
+                ' with the option reset to "". A failed reread leaves the grid as it was.
+                If _DBErrorSuccess Then _GridData_DataTable.Clear()
             Catch ex As Exception
             End Try
 
@@ -1217,6 +1217,7 @@ Public Class frmPBCOPY
 
             Dim dtl As New frmPBCOPYDetail(_ScreenTitle, selectdBonuscode, fromFY, ToFY, Overlapping)
             dtl.ShowDialog(Me)
+            dtl.Dispose()
 
         Catch ex As Exception
         End Try

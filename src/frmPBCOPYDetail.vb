@@ -158,8 +158,10 @@ Public Class frmPBCOPYDetail
                 Dim frmVIEWDETAIL As New frmViewDataTable(_ScreenTitle, _District, _FromFY, _ToFY, _BonusCode_DataTable, HoldCode)
                 ' The dialog is modal, and this handler does not return until it closes.
                 frmVIEWDETAIL.ShowDialog(Me)
+                frmVIEWDETAIL.Dispose()
 
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, _ScreenTitle)
 
             Finally
 
@@ -192,8 +194,10 @@ Public Class frmPBCOPYDetail
 
                 Dim frmVIEWDETAIL As New frmViewDataTable(_ScreenTitle, _District, _FromFY, _ToFY, _BonusCode_DataTable, HoldCode)
                 frmVIEWDETAIL.ShowDialog(Me)
+                frmVIEWDETAIL.Dispose()
 
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, _ScreenTitle)
 
             Finally
 
@@ -291,7 +295,7 @@ Public Class frmPBCOPYDetail
             End With
 
             '*** Get the Bonus Code Info
-            GetBonusCodeInfo(BusRecord)
+            If Not GetBonusCodeInfo(BusRecord) AndAlso _DBErrorMessage <> "" Then MsgBox(_DBErrorMessage, MsgBoxStyle.OkOnly, _ScreenTitle)
 
             '*** Clear grid
             grdMain.ClearGrid()
@@ -1177,6 +1181,8 @@ Public Class frmPBCOPYDetail
 
             '*** Check to see if something came back
             If Records(LBound(Records)) Is Nothing Then
+                ' A failure reply carries no records, only the server's text.
+                If MH.strStatus <> "03" Then _DBErrorMessage = strInfo
                 EntryPoint._IsProcessing = False
                 Exit Sub
 
@@ -1949,6 +1955,9 @@ Public Class frmPBCOPYDetail
                                 End With
                             Next
 
+                            '*** Indicate success
+                            _DBErrorSuccess = True
+
                         ' A database error leaves _BusinessRules as it was and records the server
                         ' text.
                         Case "04"
@@ -1999,6 +2008,7 @@ Public Class frmPBCOPYDetail
         Catch ex As Exception
         End Try
         ' This must run even if a removal above failed, or the waiting caller would never return.
+        _DBErrorMessage = "Server timed out"
         EntryPoint._IsProcessing = False
         Try
             CloseProgress()
