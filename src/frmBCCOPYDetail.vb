@@ -217,7 +217,9 @@ Public Class frmBCCOPYDetail
                 ' The dialog is modal. The form keeps its WaitCursor until the dialog closes, so
                 ' the other handlers here ignore input in the meantime.
                 objAccountView.ShowDialog(Me)
+                objAccountView.Dispose()
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, _ScreenTitle)
             Finally
                 Me.Cursor = Cursors.Default
             End Try
@@ -252,7 +254,9 @@ Public Class frmBCCOPYDetail
                                                            _BonusCode_DataTable,
                                                            pBonusCode)
                 objAccountView.ShowDialog(Me)
+                objAccountView.Dispose()
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, _ScreenTitle)
             Finally
                 Me.Cursor = Cursors.Default
             End Try
@@ -350,9 +354,9 @@ Public Class frmBCCOPYDetail
             pBuffer.ToFY = _ToFY
             pBuffer.Overlapping = _Overlap
 
-            ' The return value is not checked. On failure or timeout the table has no rows and the
-            ' loop below adds nothing.
-            GetBonusCodeInfo(pBuffer)
+            ' On failure or timeout the table has no rows and the loop below adds nothing; the
+            ' server's text or the timeout is shown.
+            If Not GetBonusCodeInfo(pBuffer) AndAlso _DBErrorMessage <> "" Then MsgBox(_DBErrorMessage, MsgBoxStyle.OkOnly, _ScreenTitle)
 
             grdMain.ClearGrid()
 
@@ -884,7 +888,7 @@ Public Class frmBCCOPYDetail
             System.Windows.Forms.Application.DoEvents()
         End While
         ' The wait above lets any request already in flight finish first. The flag is then held
-        ' until ProcessGetBonusCodeInfo or HandleTimeout clears it.
+        ' until ProcessGetBonusCodeInfo, HandleTimeout or a failed send clears it.
         _IsProcessing = True
 
         With _SCB
@@ -900,20 +904,27 @@ Public Class frmBCCOPYDetail
             AddHandler .NotifyServerTimeout, AddressOf HandleTimeout
         End With
 
-        _MySocket = _MySocketProxy
+        Try
+            _MySocket = _MySocketProxy
 
-        _MySocket.TaskInfo = New ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-        Dim cmdInfo As New ServerCommandInfo(_MySocket.TaskInfo,
-                                             "08",
-                                             "02",
-                                             "00",
-                                             "N",
-                                             SendString)
+            _MySocket.TaskInfo = New ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
+            Dim cmdInfo As New ServerCommandInfo(_MySocket.TaskInfo,
+                                                 "08",
+                                                 "02",
+                                                 "00",
+                                                 "N",
+                                                 SendString)
 
-        With _MySocket
-            .CommandInfo = cmdInfo
-            .SendCommand(.TaskInfo, .CommandInfo)
-        End With
+            With _MySocket
+                .CommandInfo = cmdInfo
+                .SendCommand(.TaskInfo, .CommandInfo)
+            End With
+        Catch ex As Exception
+            ' No reply comes for a command that could not be sent, so the flag is cleared here
+            ' and the handlers are removed below.
+            _DBErrorMessage = ex.Message
+            _IsProcessing = False
+        End Try
 
         ' DoEvents keeps the form responsive while waiting for the reply, so other handlers can
         ' run in the meantime. The WaitCursor checks in the click handlers are what keep them from
@@ -960,9 +971,10 @@ Public Class frmBCCOPYDetail
             Dim temp() As String = _SCB.Records
             ' An empty first slot means the server returned no records. The flag is cleared so the
             ' wait ends, and _DBErrorSuccess stays False, so the call reports failure and the grid
-            ' stays empty.
+            ' stays empty. A failure reply keeps the server's text as the error message.
             If temp(LBound(temp)) Is Nothing Then
                 'No records were returned
+                If MH.strStatus <> "03" Then _DBErrorMessage = strInfo
                 _IsProcessing = False
                 Exit Sub
             Else
@@ -1095,6 +1107,7 @@ Public Class frmBCCOPYDetail
         End Try
         ' Clearing the flag ends the wait loop in GetBonusCodeInfo. _DBErrorSuccess stays False,
         ' so the call returns failure and no rows are loaded.
+        _DBErrorMessage = "Server timed out"
         _IsProcessing = False
         Try
             CloseProgress()
