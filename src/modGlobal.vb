@@ -13,9 +13,9 @@ Module modGlobal
         frm.Text = title & " - " & _DistrictRecord(diNo)
     End Sub
 
-    ''' <summary>The form's own DisplayStatus shows the message.</summary>
+    ''' <summary>The form's own DisplayStatus shows the message; a form with no status line shows nothing.</summary>
     Friend Sub SetFormDisplayStatus(ByVal frm As Object, ByVal msg As String)
-        frm.DisplayStatus(msg)
+        TryCast(frm, IDataForm)?.DisplayStatus(msg)
     End Sub
 
     ''' <summary>The text in pieces of size characters; the last piece may be shorter.</summary>

@@ -174,6 +174,8 @@ Public Class BCCOPYTests
                    Press(frm, "tsbGridOutput_Click")
                    Press(frm, "tsbPrintForm_Click")
                    ClickLookup(frm, 9, 0, Sub(f)
+                                              ' A click on a blank part of a window with no status line.
+                                              Press(f, "frmBCCOPYDetail_MouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                                               Press(f, "mnuGridOutput_Click")
                                               Press(f, "tsbPrintScreen_Click")
                                               Press(f, "tsbReturn_Click")
