@@ -124,7 +124,7 @@ Module EntryPoint
 
             ' With no arguments the defaults are port 29432, stored as an Integer, and the SID
             ' from the string resources.
-            TELTANORGlobal.CmdLineDictionary.Add("PORT", 29430 + 2)
+            TELTANORGlobal.CmdLineDictionary.Add("PORT", 29432)
             TELTANORGlobal.CmdLineDictionary.Add("SID", TELTANORGlobal.GetTELTANORStringRes("SID"))
 
             Dim strPort As String = TELTANORGlobal.GetTELTANORStringRes("PORT")
