@@ -127,14 +127,9 @@ Module EntryPoint
             TELTANORGlobal.CmdLineDictionary.Add("PORT", 29432)
             TELTANORGlobal.CmdLineDictionary.Add("SID", TELTANORGlobal.GetTELTANORStringRes("SID"))
 
-            Dim strPort As String = TELTANORGlobal.GetTELTANORStringRes("PORT")
-            Dim strSID As String = TELTANORGlobal.GetTELTANORStringRes("SID")
-
         End If
 
-        Dim frm As Windows.Forms.Form = _mainForm
-
-        TELTANORClass.RegisterMainForm(frm)
+        TELTANORClass.RegisterMainForm(_mainForm)
         TELTANORGlobal.RegisterTerminator(_mainForm)
         TELTANORGlobal.RegisterSocketCallBack(_SCB)
         TELTANORGlobal.RegisterXDSCallBack(_XDSCB)
