@@ -298,7 +298,6 @@ Public Class LinkNode
                 If Not (Mid(RecordBuffers(J), K, 1) = " " OrElse Mid(RecordBuffers(J), K, 1) = "0") Then
                     MaxRecCount = MaxRecCount + 1
                     ReDim Preserve Records(MaxRecCount - 1)
-                    Strings.Mid(RecordBuffers(J), K, RecordLen)
                     Records(MaxRecCount - 1) = Mid(RecordBuffers(J), K, RecordLen)
                 End If
                 K = K + RecordLen

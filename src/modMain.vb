@@ -252,7 +252,6 @@ Module EntryPoint
                 ' Grows the result by one slot per piece. If every input string yields no pieces,
                 ' Nothing is returned.
                 ReDim Preserve L2(LastSubN - 1)
-                Call Mid(A(N), Temp, L)
                 L2(LastSubN - 1) = Mid(A(N), Temp, L)
                 Temp += L
             Next
