@@ -267,8 +267,7 @@ Module EntryPoint
     End Sub
 
     Private Function GetArrayOfQPColumnDictionaryKeys(ByVal pDicString As String) As String()
-        Dim TempVar As Object = pDicString
-        If TempVar Is Nothing Then
+        If pDicString Is Nothing Then
             Return Nothing
         Else
             Return Split(pDicString, "|")
