@@ -161,7 +161,6 @@ Public NotInheritable Class GlobalServerCalls
                         Dim records() As String = _SCB.Records
                         If records Is Nothing Then _IsProcessing = False : Exit Sub
                         If records(LBound(records)) Is Nothing Then _IsProcessing = False : Exit Sub
-                        Dim resultLen As Integer = records.Length
                         ' List replies carry the 7-character key prefix, so they are split by SIZE
                         ' rather than DLLRECSIZE.
                         Dim split() As String = EntryPoint.SplitRecords(records, GLDSYSDistrict.SIZE)
@@ -251,7 +250,6 @@ Public NotInheritable Class GlobalServerCalls
                         Dim records() As String = _SCB.Records
                         If records Is Nothing Then _IsProcessing = False : Exit Sub
                         If records(LBound(records)) Is Nothing Then _IsProcessing = False : Exit Sub
-                        Dim resultLen As Integer = records.Length
                         ' Single-record replies have no 7-character prefix, so they are split by
                         ' DLLRECSIZE. Only the first slice is used.
                         Dim split() As String = EntryPoint.SplitRecords(records, GLDSYSDistrict.DLLRECSIZE)
