@@ -149,7 +149,7 @@ Public Class Launcher
                     ' pieces.
                     Case STR_02     '' Information from the Server
                         Dim lstFixedVals() As String = Nothing
-                        If Not Nothing Is strInfo Then
+                        If strInfo IsNot Nothing Then
                             lstFixedVals = modGlobal.SplitStringIntoFixedSizeStringArray(strInfo, 72)
                         End If
                         If lstFixedVals Is Nothing OrElse lstFixedVals.Length < 1 Then
