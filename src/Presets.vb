@@ -77,9 +77,9 @@ Friend Class Presets
     End Sub
 
     Public Sub ClearPreset(ByVal ID As String)
-        ' CStr of Nothing gives an empty string here, so both a null and an empty ID return
+        ' Len of Nothing is 0 here, so both a null and an empty ID return
         ' without doing anything.
-        If Len(CStr(ID)) = 0 Then
+        If Len(ID) = 0 Then
             Return
         End If
 
