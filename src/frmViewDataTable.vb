@@ -9,7 +9,7 @@ Public Class frmViewDataTable
    Private _FromFY As String = ""
    Private _ToFY As String = ""
    Private _CompareCol As New DataGridViewImageColumn
-   Private _HoldDataTabe As DataTable
+   Private _HoldDataTable As DataTable
    Private _Code As String
    '''''' Column Def
    Const CField As Integer = 0
@@ -31,7 +31,7 @@ Public Class frmViewDataTable
       _District = pDistrict
       _FromFY = pFromFY
       _ToFY = pToFY
-      _HoldDataTabe = pDataTable
+      _HoldDataTable = pDataTable
       _Code = pCode
       grpGrid.Text = EntryPoint._DistrictRecord(_District) & "    " & "Code: " & _Code
    End Sub
@@ -110,7 +110,7 @@ Public Class frmViewDataTable
          ' in the DataView filter expression. An undoubled quote would end the literal early and
          ' break the filter.
          filterString = "Code = '" & Replace(_Code, "'", "''") & "' AND Year = '" & Replace(_FromFY, "'", "''") & "'"
-         Dim tempDataView As New DataView(_HoldDataTabe, filterString, "Code", DataViewRowState.CurrentRows)
+         Dim tempDataView As New DataView(_HoldDataTable, filterString, "Code", DataViewRowState.CurrentRows)
          If tempDataView.Count <> 0 Then
             hasFromRecord = True
             ' Only the first matching row is compared. Any further rows with the same code and
@@ -118,7 +118,7 @@ Public Class frmViewDataTable
             copyOfFromRecord = tempDataView(0).Row
          End If
          filterString = "Code = '" & Replace(_Code, "'", "''") & "' AND Year = '" & Replace(_ToFY, "'", "''") & "'"
-         tempDataView = New DataView(_HoldDataTabe, filterString, "Code", DataViewRowState.CurrentRows)
+         tempDataView = New DataView(_HoldDataTable, filterString, "Code", DataViewRowState.CurrentRows)
          If tempDataView.Count <> 0 Then
             hasToRecord = True
             copyOfToRecord = tempDataView(0).Row
@@ -128,13 +128,13 @@ Public Class frmViewDataTable
          ' One grid row is added per table column, in column order, so grid row Row always
          ' describes table column i.
          Dim Row As Integer = -1
-         For i As Integer = 0 To _HoldDataTabe.Columns.Count - 1
+         For i As Integer = 0 To _HoldDataTable.Columns.Count - 1
             With grdMain
                Row = Row + 1
                .AddRow()
                ' The field caption is written even when neither year has a record, so the grid
                ' always lists every column of the table.
-               .SetCellValue(CField, Row, _HoldDataTabe.Columns(i).Caption)
+               .SetCellValue(CField, Row, _HoldDataTable.Columns(i).Caption)
                If hasFromRecord = True Then
                   .SetCellValue(CFYFrom, Row, copyOfFromRecord(i).ToString.Trim)
                End If
@@ -157,7 +157,7 @@ Public Class frmViewDataTable
                ' The two records are picked by different years, so Year would always show as
                ' differing. Its icon is replaced by a near-blank bitmap, with the Plum background
                ' made transparent.
-               If _HoldDataTabe.Columns(i).Caption = "Year" Then
+               If _HoldDataTable.Columns(i).Caption = "Year" Then
                   Dim MyPen As New Pen(Color.Green, 9)
                   Dim MyBitMap As Bitmap = New Bitmap(1, 1)
                   Dim myGraphic As Graphics = Graphics.FromImage(MyBitMap)
