@@ -200,8 +200,8 @@ Public Class frmViewDataTable
    Private Sub FormatMainGrid()
       With grdMain
          .AutoGenerateColumns = False
-         .GridFont = New System.Drawing.Font("Courier New", CType(9.0!, Single), System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-         .HeaderFont = New System.Drawing.Font("Courier New", CType(9.0!, Single), System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+         .GridFont = New System.Drawing.Font("Courier New", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+         .HeaderFont = New System.Drawing.Font("Courier New", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
          .Editable = True
             .ReadOnly = False
             .AllowUserToOrderColumns = True
