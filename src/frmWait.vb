@@ -48,9 +48,9 @@ Partial Public Class frmWait
         StringFormat1.Alignment = StringAlignment.Center
         StringFormat1.LineAlignment = StringAlignment.Center
         graphicspath1 = New GraphicsPath
-        ' Style 1 is FontStyle.Bold and 14 is the em size. The text is centred in picMessage's
+        ' 14 is the em size. The text is centred in picMessage's
         ' client area.
-        graphicspath1.AddString(If(_waitMessage, ""), Me.Font.FontFamily, 1, 14, Me.picMessage.ClientRectangle, StringFormat1)
+        graphicspath1.AddString(If(_waitMessage, ""), Me.Font.FontFamily, FontStyle.Bold, 14, Me.picMessage.ClientRectangle, StringFormat1)
         Application.DoEvents()
         e.Graphics.FillPath(SolidBrush1, graphicspath1)
         SolidBrush1.Dispose() : StringFormat1.Dispose() : graphicspath1.Dispose()
