@@ -124,17 +124,12 @@ Module EntryPoint
 
             ' With no arguments the defaults are port 29432, stored as an Integer, and the SID
             ' from the string resources.
-            TELTANORGlobal.CmdLineDictionary.Add("PORT", 29430 + 2)
+            TELTANORGlobal.CmdLineDictionary.Add("PORT", 29432)
             TELTANORGlobal.CmdLineDictionary.Add("SID", TELTANORGlobal.GetTELTANORStringRes("SID"))
-
-            Dim strPort As String = TELTANORGlobal.GetTELTANORStringRes("PORT")
-            Dim strSID As String = TELTANORGlobal.GetTELTANORStringRes("SID")
 
         End If
 
-        Dim frm As Windows.Forms.Form = _mainForm
-
-        TELTANORClass.RegisterMainForm(frm)
+        TELTANORClass.RegisterMainForm(_mainForm)
         TELTANORGlobal.RegisterTerminator(_mainForm)
         TELTANORGlobal.RegisterSocketCallBack(_SCB)
         TELTANORGlobal.RegisterXDSCallBack(_XDSCB)
@@ -257,7 +252,6 @@ Module EntryPoint
                 ' Grows the result by one slot per piece. If every input string yields no pieces,
                 ' Nothing is returned.
                 ReDim Preserve L2(LastSubN - 1)
-                Call Mid(A(N), Temp, L)
                 L2(LastSubN - 1) = Mid(A(N), Temp, L)
                 Temp += L
             Next
@@ -273,8 +267,7 @@ Module EntryPoint
     End Sub
 
     Private Function GetArrayOfQPColumnDictionaryKeys(ByVal pDicString As String) As String()
-        Dim TempVar As Object = pDicString
-        If TempVar Is Nothing Then
+        If pDicString Is Nothing Then
             Return Nothing
         Else
             Return Split(pDicString, "|")
