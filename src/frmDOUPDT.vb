@@ -27,7 +27,7 @@ Public Class frmDOUPDT
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        PeformStartupChores()
+        PerformStartupChores()
     End Sub
 
     Public Sub New(ByVal caller As Object, ByVal reportReq As Request)
@@ -37,7 +37,7 @@ Public Class frmDOUPDT
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        PeformStartupChores()
+        PerformStartupChores()
 
     End Sub
 
@@ -71,7 +71,7 @@ Public Class frmDOUPDT
 
     End Sub
 
-    Private Sub PeformStartupChores()
+    Private Sub PerformStartupChores()
         SetupToolbarAndMenus()
         ' The status manager must exist before anything calls DisplayStatus, which dereferences
         ' SSManager.

@@ -38,7 +38,7 @@ Public Class frmOPUPDT
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        PeformStartupChores()
+        PerformStartupChores()
     End Sub
 
     Public Sub New(ByVal caller As Object, ByVal reportReq As Request)
@@ -48,7 +48,7 @@ Public Class frmOPUPDT
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        PeformStartupChores()
+        PerformStartupChores()
     End Sub
 
 #End Region
@@ -96,7 +96,7 @@ Public Class frmOPUPDT
             qtxtParmData.Text = ""
         End If
     End Sub
-    Private Sub PeformStartupChores()
+    Private Sub PerformStartupChores()
         'Call the routine to set the toolbar and menus
         SetupToolbarAndMenus()
 

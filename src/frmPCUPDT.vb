@@ -15,7 +15,7 @@ Public Class frmPCUPDT
     Public Sub New(ByVal caller As Object, ByVal referenceNode As LinkNode, ByVal reportReq As Request)
         MyBase.New(caller, referenceNode, reportReq)
         InitializeComponent()
-        PeformStartupChores()
+        PerformStartupChores()
         EnableDisableFields()
     End Sub
 
@@ -23,7 +23,7 @@ Public Class frmPCUPDT
         MyBase.new(caller, reportReq)
         InitializeComponent()
 
-        PeformStartupChores()
+        PerformStartupChores()
         EnableDisableFields()
     End Sub
 #End Region
@@ -50,7 +50,7 @@ Public Class frmPCUPDT
         End If
     End Sub
 
-    Private Sub PeformStartupChores()
+    Private Sub PerformStartupChores()
 
         SetupToolbarAndMenus()
 

@@ -17,13 +17,13 @@ Public Class frmPSCUPD : Inherits VirtualDataForm
         InitializeComponent()
         ' InitializeComponent must run first because the startup chores set icons and tooltips on
         ' the designer-created toolbar and menu items.
-        PeformStartupChores()
+        PerformStartupChores()
     End Sub
 
     Sub New(caller As Object, reportReq As Request)
         MyBase.New(caller, reportReq)
         InitializeComponent()
-        PeformStartupChores()
+        PerformStartupChores()
     End Sub
 
     Private Sub SaveEnable(EnableVal As Boolean)
@@ -42,7 +42,7 @@ Public Class frmPSCUPD : Inherits VirtualDataForm
         End If
     End Sub
 
-    Private Sub PeformStartupChores()
+    Private Sub PerformStartupChores()
 
         SetupToolbarAndMenus()
         ' _SSManager must exist before anything calls DisplayStatus, which uses SSManager

@@ -20,7 +20,7 @@ Public Class frmPUUPDT
         ' This call is required by the designer.
         InitializeComponent()
         ' Startup runs after InitializeComponent because it sets up the designer's controls.
-        PeformStartupChores()
+        PerformStartupChores()
         ' Add any initialization after the InitializeComponent() call.
 
     End Sub
@@ -30,7 +30,7 @@ Public Class frmPUUPDT
 
         ' This call is required by the designer.
         InitializeComponent()
-        PeformStartupChores()
+        PerformStartupChores()
         ' Add any initialization after the InitializeComponent() call.
 
     End Sub
@@ -60,7 +60,7 @@ Public Class frmPUUPDT
 
     End Sub
 
-    Private Sub PeformStartupChores()
+    Private Sub PerformStartupChores()
         SetupToolbarAndMenus()
 
 
