@@ -119,8 +119,6 @@ Imports TELTANORSystem.Databases.PERPAY
                 i += 1
                 ReDim Preserve B(i - 1) 'don't worry, just do it
 
-                'just for reference
-                Call Mid(A(k), j, L)
                 B(i - 1) = Mid(A(k), j, L)
                 j += L
             Next m
