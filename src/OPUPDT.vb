@@ -285,7 +285,6 @@ Imports TELTANORSystem.Databases.PERPAY
     End Sub
     Protected Friend Sub Update(ByRef UpdateSocket As TELTANORSocketProxy, ByVal opt As TELTANORSystem.Databases.PERPAY.PROG_OPTION)
         '//this sub sends the update request for OPUPDT to the server.
-        Dim OPTSize As Integer = TELTANORSystem.Databases.PERPAY.PROG_OPTION.GetSize(_MySocketProxy.ServerDataType) '//get data size for opt
         ' The handlers are attached before the command is sent, so a fast reply is not missed.
         AddHandler _SCB.NotifyReceiveComplete, AddressOf UpdateDone
         AddHandler _SCB.NotifyServerTimeout, AddressOf HandleTimeout
@@ -314,7 +313,6 @@ Imports TELTANORSystem.Databases.PERPAY
     End Sub
     Protected Friend Sub Delete(ByRef DeleteSocket As TELTANORSocketProxy, ByVal opt As TELTANORSystem.Databases.PERPAY.PROG_OPTION)
         '//this sub sends the command to inactivate a given Program Option record.
-        Dim OPTSize As Integer = TELTANORSystem.Databases.PERPAY.PROG_OPTION.GetSize(_MySocketProxy.ServerDataType)
         AddHandler _SCB.NotifyReceiveComplete, AddressOf DeleteDone
         AddHandler _SCB.NotifyServerTimeout, AddressOf HandleTimeout
         AddHandler _SCB.NotifyErrorInfo, AddressOf HandleError
