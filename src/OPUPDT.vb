@@ -437,11 +437,11 @@ Imports TELTANORSystem.Databases.PERPAY
                             ' district with "PCTL" in characters 3 to 6 (for example "XXPCTL"),
                             ' and district "00" with "V0" followed by four digits (for example
                             ' "V01234").
-                            Dim NotOPT = True
+                            Dim KeepRecord = True
                             Try
                                 If bigpackage.OPUPDTRec.DiNo.ToString = "00" Then
                                     If Mid(bigpackage.OPUPDTRec.ProgName.ToString, 1, 2) = "W2" Then
-                                        NotOPT = False
+                                        KeepRecord = False
                                     End If
                                 End If
                             Catch e As Exception
@@ -449,7 +449,7 @@ Imports TELTANORSystem.Databases.PERPAY
                             End Try
                             Try
                                 If Mid(bigpackage.OPUPDTRec.ProgName.ToString, 3, 4) = "PCTL" Then
-                                    NotOPT = False
+                                    KeepRecord = False
                                 End If
                             Catch e As Exception
 
@@ -461,7 +461,7 @@ Imports TELTANORSystem.Databases.PERPAY
                                             If IsNumeric(Mid(bigpackage.OPUPDTRec.ProgName.ToString, 4, 1)) Then
                                                 If IsNumeric(Mid(bigpackage.OPUPDTRec.ProgName.ToString, 5, 1)) Then
                                                     If IsNumeric(Mid(bigpackage.OPUPDTRec.ProgName.ToString, 6, 1)) Then
-                                                        NotOPT = False
+                                                        KeepRecord = False
                                                     End If
                                                 End If
                                             End If
@@ -474,7 +474,7 @@ Imports TELTANORSystem.Databases.PERPAY
 
                             End Try
                             Try
-                                If NotOPT Then
+                                If KeepRecord Then
                                     ' The key is DiNo followed by ProgName and the value is the
                                     ' ParmData text. Hashtable.Add throws on a duplicate key,
                                     ' which is caught, so the first record with a given key wins.
