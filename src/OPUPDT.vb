@@ -403,7 +403,7 @@ Imports TELTANORSystem.Databases.PERPAY
                 _IsProcessing = False
                 RaiseEvent NotifyGetAllRecordsDone()
             Case Else
-                Dim RecLen As Integer = (TELTANORSystem.Databases.PERPAY.PROG_OPTION.GetSize(_MySocketProxy.ServerDataType))
+                Dim RecLen As Integer = TELTANORSystem.Databases.PERPAY.PROG_OPTION.GetSize(_MySocketProxy.ServerDataType)
                 Dim tempStringArray() As String = _SCB.Records '//This is an array of strings
 
                 '//based on the requestinfo(..receiveinfo as string) from server, parse data accordingly 
@@ -428,7 +428,7 @@ Imports TELTANORSystem.Databases.PERPAY
                                 ' When FromString throws, OPUPDTRec keeps the record from the
                                 ' previous pass (or the one built at 372), so its key repeats and
                                 ' the Add below throws and is skipped.
-                                bigpackage.OPUPDTRec = bigpackage.OPUPDTRec.FromString((incomingTable(iterator)), _MySocketProxy.ServerDataType)
+                                bigpackage.OPUPDTRec = bigpackage.OPUPDTRec.FromString(incomingTable(iterator), _MySocketProxy.ServerDataType)
                             Catch
                             End Try
 
