@@ -135,8 +135,8 @@ Public Class frmOPUPDT
         'load the combo box for the caller
         valEnum = _ProgOptsHash.Keys.GetEnumerator()
         While valEnum.MoveNext()
-            Dim vendor As String = valEnum.Current
-            cboProgName.Items.Add(vendor.ToString())
+            Dim item As String = valEnum.Current
+            cboProgName.Items.Add(item.ToString())
         End While
         cboProgName.Sorted = True
         'Set the dirty fields flag to false to avoid any record update saving
@@ -416,8 +416,8 @@ Public Class frmOPUPDT
         'load the combo box for the caller
         Dim valEnum As Collections.IEnumerator = _ProgOptsHash.Keys.GetEnumerator()
         While valEnum.MoveNext()
-            Dim vendor As String = valEnum.Current
-            cboProgName.Items.Add(vendor.ToString())
+            Dim item As String = valEnum.Current
+            cboProgName.Items.Add(item.ToString())
         End While
         cboProgName.Sorted = True
 
