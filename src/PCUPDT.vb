@@ -560,8 +560,6 @@
 
         ' Reacts only to command "05" with option "01", the pair AddRecord sends.
         If MH.strCmd = "05" And MH.strOption = "01" Then
-            Dim theRecSize As Integer = CInt(MH.strRec_Size)
-            Dim theNumRecs As Integer = CInt(MH.strNum_Recs)
             Select Case MH.strStatus
                 ' Statuses "01" and "02" are not final: the handlers stay attached and the
                 ' wait continues.
@@ -654,8 +652,6 @@
         ' Reacts only to command "04" with option "01", the pair UpdateRecord sends; statuses
         ' are handled as in ProcessAddRecordReturn.
         If MH.strCmd = "04" And MH.strOption = "01" Then
-            Dim theRecSize As Integer = CInt(MH.strRec_Size)
-            Dim theNumRecs As Integer = CInt(MH.strNum_Recs)
             Select Case MH.strStatus
                 Case "01"
                     EntryPoint._IsProcessing = True
@@ -731,8 +727,6 @@
         ' Reacts only to command "06" with option "01", the pair DeleteRecord sends; statuses
         ' are handled as in ProcessAddRecordReturn.
         If MH.strCmd = "06" And MH.strOption = "01" Then
-            Dim theRecSize As Integer = CInt(MH.strRec_Size)
-            Dim theNumRecs As Integer = CInt(MH.strNum_Recs)
             Select Case MH.strStatus
                 Case "01"
                     EntryPoint._IsProcessing = True
