@@ -822,8 +822,7 @@ Public Class frmPCUPDT
 
         GetRecord()
 
-        Dim frmObject As Form = Me
-        TELTANORNetBase.SaveCustomSettings.LoadFormSettings(frmObject, 899, 595, "")
+        TELTANORNetBase.SaveCustomSettings.LoadFormSettings(Me, 899, 595, "")
 
 
     End Sub
@@ -832,13 +831,10 @@ Public Class frmPCUPDT
                                       ByVal e As System.Windows.Forms.FormClosingEventArgs) _
                                       Handles Me.FormClosing
 
-        Dim myForm As Form = Me
-        TELTANORNetBase.SaveCustomSettings.SaveFormSettings(myForm, "")
-        Dim gridOBJ As TELTANORSystem.GUI.Controls.TELTANORGridNET = grdMain
+        TELTANORNetBase.SaveCustomSettings.SaveFormSettings(Me, "")
         ' The key "frmPCUPDTGrid" has to match the one FormatMainGrid loads with, or saved grid
         ' layouts are never restored.
-        TELTANORNetBase.SaveCustomSettings.SaveGridSettings(gridOBJ, True, True, True, "frmPCUPDTGrid")
-        grdMain = gridOBJ
+        TELTANORNetBase.SaveCustomSettings.SaveGridSettings(grdMain, True, True, True, "frmPCUPDTGrid")
 
     End Sub
 
@@ -1369,11 +1365,9 @@ Public Class frmPCUPDT
             .Columns.Item("Date3").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
             .Columns.Item("Date3").DefaultCellStyle.Format = "MM/dd/yyyy"
 
-            Dim tmp As TELTANORSystem.GUI.Controls.TELTANORGridNET = grdMain
             ' Saved widths and layout are applied only after all seven columns exist, so the
             ' settings have columns to match.
-            TELTANORNetBase.SaveCustomSettings.LoadGridSettings(tmp, True, True, False, "frmPCUPDTGrid")
-            grdMain = tmp
+            TELTANORNetBase.SaveCustomSettings.LoadGridSettings(grdMain, True, True, False, "frmPCUPDTGrid")
         End With
     End Sub
 
