@@ -1180,7 +1180,6 @@ Public Class frmPCUPDT
         DR.Item("Description") = "       "
         _PayName1DataSet.Rows.Add(DR)
 
-        Dim AutoCompleteCol As AutoCompleteStringCollection = New AutoCompleteStringCollection
         Try
             If Not IsNothing(_CurrentRecords.PayNames) Then
                 For i As Integer = 0 To UBound(_CurrentRecords.PayNames)
@@ -1439,8 +1438,6 @@ Public Class frmPCUPDT
     Private Sub DoneGettingBackgroundMF(ByVal sender As Object) Handles _XDSCBBackground.DoneGettingMF
         Dim tmpSearchFields As New Dictionary(Of String, Object)
         tmpSearchFields.Clear()
-
-        Dim XDSDataType As Int32 = IIf(Trim(EntryPoint._MySocketProxy.ServerDataType) = "MPE", 2, 3)
 
         If _DistrictsDictionary.Count = 0 Then
             tmpSearchFields.Clear()
