@@ -932,12 +932,12 @@ Public Class frmPCUPDT
         End If
 
         ' ValidData returns a message to show. An empty or blank string means the data passed.
-        Dim ValidByte As String = _CurrentRecords.ValidData
+        Dim ValidMessage As String = _CurrentRecords.ValidData
 
         'check to see if we have good data
-        If ValidByte.Trim() <> "" Then
+        If ValidMessage.Trim() <> "" Then
 
-            MessageBox.Show(ValidByte, "Save Data", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(ValidMessage, "Save Data", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Enabled = True
 
             Return False
