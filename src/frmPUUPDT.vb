@@ -66,7 +66,7 @@ Public Class frmPUUPDT
 
         ' DisplayStatus goes through SSManager, so no status message can be shown before this line
         ' runs.
-        _SSManager = New TELTANORStatusStripManager(CType(Me, System.Windows.Forms.Form))
+        _SSManager = New TELTANORStatusStripManager(Me)
         _SSManager.SetUpStatusStrips(True, True, True, False, False, False, True, True, True, _
                TELTANOREnumerations.TELTANORStatusStripMode.Normal, TELTANOREnumerations.DATA_FORM_MODE.READY_FORM_MODE)
 
@@ -367,7 +367,7 @@ Public Class frmPUUPDT
 
             Case "tsbPrintForm", "tsmPrintForm"
 
-                TELTANORFormPrinter.PrintForm(CType(Me, System.Windows.Forms.Form), True, True)
+                TELTANORFormPrinter.PrintForm(Me, True, True)
         End Select
     End Sub
 
