@@ -241,7 +241,7 @@ Public Class TaxFileInfo
             Throw New System.InvalidCastException(String.Format("The buffer length should be exactly {0}", BUFFER_LENGTH))
         End If
         Dim fi As New TaxFileInfo()
-        fi.Info = buffer.Substring(0, 30)
+        fi.Info = buffer.Substring(0, BUFFER_LENGTH)
         Return fi
     End Function
     ''' <summary>
