@@ -72,8 +72,6 @@ Public Class DOUPDT
     End Property
 
     Private Sub UpdateDone(ByVal sender As Object, ByRef MH As TELTANORSystem.TELTANORNetBase.TELTANORSocketProxy.MessageHeaderNET, ByVal strInfo As String, ByVal ServerReqStatus As TELTANORSystem.TELTANORNetBase.TELTANORSocketProxy.ServerRequestStatus)
-        Dim Answer As Integer
-
         ' Each request adds these handlers again, so they must be removed here or the next reply
         ' would reach this method twice.
         RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf UpdateDone
@@ -86,7 +84,7 @@ Public Class DOUPDT
         Select Case MH.strStatus
             Case "04", "05", "06"
                 ' DBase Error or TELTANOR Error occurred
-                Answer = MsgBox("Problem encountered with record update." & vbCrLf & _
+                MsgBox("Problem encountered with record update." & vbCrLf & _
                                  "The server returned the following message: " & strInfo, MsgBoxStyle.Exclamation, ApplicationFriendlyName & " - Operation Failed")
                 _IsUpdating = False
                 EntryPoint._mainForm.DisplayStatus("")
