@@ -171,7 +171,6 @@ Public Class DOUPDT
 
     Protected Friend Sub Update(ByRef UpdateSocket As TELTANORSystem.TELTANORNetBase.TELTANORSocketProxy, ByVal nde As TELTANORSystem.Databases.PERPAY.M_FIELD_DEF)
         Dim strRec As String
-        Dim strTmp As String
         Dim lngLen As Integer
 
         ' The server expects a fixed-length record. For example, with a length of 10, "ABC" is
@@ -187,9 +186,7 @@ Public Class DOUPDT
         EntryPoint._mainForm.DisplayStatus("Processing DOUPDT Update")
         ShowProgress(ApplicationFriendlyName, "Processing DOUPDT", 1, True, False, 0)
 
-        strTmp = nde.AsString(EntryPoint._MySocketProxy.ServerDataType) & Space(lngLen)
-
-        strRec = Left(strTmp, lngLen)
+        strRec = Left(nde.AsString(EntryPoint._MySocketProxy.ServerDataType) & Space(lngLen), lngLen)
 
         UpdateSocket.SendCommand(New TELTANORDataStructures.ServerCommandInfo(UpdateSocket.TaskInfo, "03", "02", "00", "Y", strRec))
         ' The caller is blocked while messages are pumped, until UpdateDone, HandleTimeout or
