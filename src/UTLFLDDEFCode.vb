@@ -458,10 +458,7 @@ End Class
 
     Protected Friend Sub Update(ByRef UpdateSocket As TELTANORSystem.TELTANORNetBase.TELTANORSocketProxy, ByVal def As TELTANORSystem.Databases.PERPAY.M_FIELD_DEF)
 
-        Dim SizeOfRecord As Integer
         Dim strToSend As String
-
-        SizeOfRecord = TELTANORSystem.Databases.PERPAY.M_FIELD_DEF.GetSize(EntryPoint._MySocketProxy.ServerDataType)
 
         AddHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf UpdateDone
         AddHandler EntryPoint._SCB.NotifyServerTimeout, AddressOf HandleTimeout
@@ -472,7 +469,7 @@ End Class
         EntryPoint._mainForm.DisplayStatus("Processing PFUPDT Update")
         TELTANORSystem.TELTANORNetBase.TELTANORGlobal.ShowProgress(TELTANORSystem.TELTANORNetBase.TELTANORGlobal.ApplicationFriendlyName, "Processing PFUPDT", 1, True)
 
-        ' Unlike PSCUPD.Update, the payload is not cut to SizeOfRecord, so its length follows
+        ' Unlike PSCUPD.Update, the payload is not cut to the record size, so its length follows
         ' ZeroPad, the 20 spaces and AsString.
         strToSend = ZeroPad(def.DiNo, 3) & Space(20) & def.AsString(EntryPoint._MySocketProxy.ServerDataType)
 
