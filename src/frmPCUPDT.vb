@@ -201,11 +201,11 @@ Public Class frmPCUPDT
                 ' the district key. Pay names are padded to six characters to match the record
                 ' layout.
                 For rPosition = 0 To grdMain.RowCount - 1
-                    Dim tmpDis As String = Mid(CType(grdMain.GetCellValue(0, rPosition), String), 1, 2)
-                    Dim tmpPayName1 As String = Convert.ToString(grdMain.GetCellValue(1, rPosition)).PadRight(6, " ")
+                    Dim tmpDis As String = Mid(CType(grdMain.GetCellValue(CDistrict, rPosition), String), 1, 2)
+                    Dim tmpPayName1 As String = Convert.ToString(grdMain.GetCellValue(CPayName1, rPosition)).PadRight(6, " ")
                     Dim tmpDate1S As String = ""
                     Try
-                        tmpDate1S = CType(grdMain.GetCellValue(2, rPosition), String)
+                        tmpDate1S = CType(grdMain.GetCellValue(CDate1, rPosition), String)
                     Catch ex As Exception
 
                     End Try
@@ -217,10 +217,10 @@ Public Class frmPCUPDT
                     Catch ex As Exception
 
                     End Try
-                    Dim tmpPayName2 As String = Convert.ToString(grdMain.GetCellValue(3, rPosition)).PadRight(6, " ")
+                    Dim tmpPayName2 As String = Convert.ToString(grdMain.GetCellValue(CPayName2, rPosition)).PadRight(6, " ")
                     Dim tmpDate2S As String = ""
                     Try
-                        tmpDate2S = CType(grdMain.GetCellValue(4, rPosition), String)
+                        tmpDate2S = CType(grdMain.GetCellValue(CDate2, rPosition), String)
                     Catch ex As Exception
 
                     End Try
@@ -230,10 +230,10 @@ Public Class frmPCUPDT
                     Catch ex As Exception
 
                     End Try
-                    Dim tmpPayName3 As String = Convert.ToString(grdMain.GetCellValue(5, rPosition)).PadRight(6, " ")
+                    Dim tmpPayName3 As String = Convert.ToString(grdMain.GetCellValue(CPayName3, rPosition)).PadRight(6, " ")
                     Dim tmpDate3S As String = ""
                     Try
-                        tmpDate3S = CType(grdMain.GetCellValue(6, rPosition), String)
+                        tmpDate3S = CType(grdMain.GetCellValue(CDate3, rPosition), String)
                     Catch ex As Exception
 
                     End Try
@@ -355,11 +355,11 @@ Public Class frmPCUPDT
             ' _CurrentRecords before the defaults overwrite them, or they would be lost when the
             ' grid is rebuilt.
             For rPosition = 0 To grdMain.RowCount - 1
-                Dim tmpDis As String = Mid(CType(grdMain.GetCellValue(0, rPosition), String), 1, 2)
-                Dim tmpPayName1 As String = Convert.ToString(grdMain.GetCellValue(1, rPosition)).PadRight(6, " ")
+                Dim tmpDis As String = Mid(CType(grdMain.GetCellValue(CDistrict, rPosition), String), 1, 2)
+                Dim tmpPayName1 As String = Convert.ToString(grdMain.GetCellValue(CPayName1, rPosition)).PadRight(6, " ")
                 Dim tmpDate1S As String = ""
                 Try
-                    tmpDate1S = CType(grdMain.GetCellValue(2, rPosition), String)
+                    tmpDate1S = CType(grdMain.GetCellValue(CDate1, rPosition), String)
                 Catch ex As Exception
 
                 End Try
@@ -369,10 +369,10 @@ Public Class frmPCUPDT
                 Catch ex As Exception
 
                 End Try
-                Dim tmpPayName2 As String = Convert.ToString(grdMain.GetCellValue(3, rPosition)).PadRight(6, " ")
+                Dim tmpPayName2 As String = Convert.ToString(grdMain.GetCellValue(CPayName2, rPosition)).PadRight(6, " ")
                 Dim tmpDate2S As String = ""
                 Try
-                    tmpDate2S = CType(grdMain.GetCellValue(4, rPosition), String)
+                    tmpDate2S = CType(grdMain.GetCellValue(CDate2, rPosition), String)
                 Catch ex As Exception
 
                 End Try
@@ -382,10 +382,10 @@ Public Class frmPCUPDT
                 Catch ex As Exception
 
                 End Try
-                Dim tmpPayName3 As String = Convert.ToString(grdMain.GetCellValue(5, rPosition)).PadRight(6, " ")
+                Dim tmpPayName3 As String = Convert.ToString(grdMain.GetCellValue(CPayName3, rPosition)).PadRight(6, " ")
                 Dim tmpDate3S As String = ""
                 Try
-                    tmpDate3S = CType(grdMain.GetCellValue(6, rPosition), String)
+                    tmpDate3S = CType(grdMain.GetCellValue(CDate3, rPosition), String)
                 Catch ex As Exception
 
                 End Try
@@ -443,15 +443,15 @@ Public Class frmPCUPDT
                     grdMain.AddRow()
                     grdRowPtr += 1
 
-                    grdMain.SetCellValue(0, grdRowPtr, .District & " - " & .Name)
+                    grdMain.SetCellValue(CDistrict, grdRowPtr, .District & " - " & .Name)
                     ' A combo cell's value has to exist in its column's data source, so a pay name
                     ' that is not in the list is left blank.
-                    If IsValidPayName(.PayName1) Then grdMain.SetCellValue(1, grdRowPtr, .PayName1)
-                    grdMain.SetCellValue(2, grdRowPtr, .Date1)
-                    If IsValidPayName(.PayName2) Then grdMain.SetCellValue(3, grdRowPtr, .PayName2)
-                    grdMain.SetCellValue(4, grdRowPtr, .Date2)
-                    If IsValidPayName(.PayName3) Then grdMain.SetCellValue(5, grdRowPtr, .PayName3)
-                    grdMain.SetCellValue(6, grdRowPtr, .Date3)
+                    If IsValidPayName(.PayName1) Then grdMain.SetCellValue(CPayName1, grdRowPtr, .PayName1)
+                    grdMain.SetCellValue(CDate1, grdRowPtr, .Date1)
+                    If IsValidPayName(.PayName2) Then grdMain.SetCellValue(CPayName2, grdRowPtr, .PayName2)
+                    grdMain.SetCellValue(CDate2, grdRowPtr, .Date2)
+                    If IsValidPayName(.PayName3) Then grdMain.SetCellValue(CPayName3, grdRowPtr, .PayName3)
+                    grdMain.SetCellValue(CDate3, grdRowPtr, .Date3)
 
                 End If
             End With
@@ -502,13 +502,13 @@ Public Class frmPCUPDT
                             grdMain.AddRow()
                             Dim tempRow As Integer = grdMain.RowCount - 1
 
-                            grdMain.SetCellValue(0, tempRow, .District & " - " & .Name)
-                            If IsValidPayName(.PayName1) Then grdMain.SetCellValue(1, tempRow, .PayName1)
-                            grdMain.SetCellValue(2, tempRow, .Date1)
-                            If IsValidPayName(.PayName2) Then grdMain.SetCellValue(3, tempRow, .PayName2)
-                            grdMain.SetCellValue(4, tempRow, .Date2)
-                            If IsValidPayName(.PayName3) Then grdMain.SetCellValue(5, tempRow, .PayName3)
-                            grdMain.SetCellValue(6, tempRow, .Date3)
+                            grdMain.SetCellValue(CDistrict, tempRow, .District & " - " & .Name)
+                            If IsValidPayName(.PayName1) Then grdMain.SetCellValue(CPayName1, tempRow, .PayName1)
+                            grdMain.SetCellValue(CDate1, tempRow, .Date1)
+                            If IsValidPayName(.PayName2) Then grdMain.SetCellValue(CPayName2, tempRow, .PayName2)
+                            grdMain.SetCellValue(CDate2, tempRow, .Date2)
+                            If IsValidPayName(.PayName3) Then grdMain.SetCellValue(CPayName3, tempRow, .PayName3)
+                            grdMain.SetCellValue(CDate3, tempRow, .Date3)
 
                             Exit For
                         End If
@@ -516,7 +516,7 @@ Public Class frmPCUPDT
                 Next
                 grdMain.Width += 1
                 grdMain.Width -= 1
-                grdMain.SortByColumn(0, SortOrder.None)
+                grdMain.SortByColumn(CDistrict, SortOrder.None)
                 _LoadingRecords = False
                 EnableDisableFields()
                 Enabled = True
@@ -561,7 +561,7 @@ Public Class frmPCUPDT
 
             ' Date columns are compared as dates, so "1/2/2020" and "01/02/2020" do not count as a
             ' change. Two unparseable values both become ZERO_DATE and also count as equal.
-            If e.ColumnIndex = 2 Or e.ColumnIndex = 4 Or e.ColumnIndex = 6 Then
+            If e.ColumnIndex = CDate1 Or e.ColumnIndex = CDate2 Or e.ColumnIndex = CDate3 Then
                 Try
                     Dim tmpDate1 As Date = TELTANORDateTimePicker2.ZERO_DATE
                     Try
@@ -659,7 +659,7 @@ Public Class frmPCUPDT
 
 
         ' The district key is the first two characters of the "DD - Name" text in column 0.
-        Dim tmpCellValue As String = CType(grdMain.GetCellValue(0, grdMain.GetCurrentRow()), String)
+        Dim tmpCellValue As String = CType(grdMain.GetCellValue(CDistrict, grdMain.GetCurrentRow()), String)
 
         Dim currentDIS As String = ""
         Try
@@ -701,13 +701,13 @@ Public Class frmPCUPDT
             With _CurrentRecords.Records(i)
                 If .DistUsed Then
                     grdMain.AddRow()
-                    grdMain.SetCellValue(0, i, .District & " - " & .Name)
-                    If IsValidPayName(.PayName1) Then grdMain.SetCellValue(1, i, .PayName1)
-                    grdMain.SetCellValue(2, i, .Date1)
-                    If IsValidPayName(.PayName2) Then grdMain.SetCellValue(3, i, .PayName2)
-                    grdMain.SetCellValue(4, i, .Date2)
-                    If IsValidPayName(.PayName3) Then grdMain.SetCellValue(5, i, .PayName3)
-                    grdMain.SetCellValue(6, i, .Date3)
+                    grdMain.SetCellValue(CDistrict, i, .District & " - " & .Name)
+                    If IsValidPayName(.PayName1) Then grdMain.SetCellValue(CPayName1, i, .PayName1)
+                    grdMain.SetCellValue(CDate1, i, .Date1)
+                    If IsValidPayName(.PayName2) Then grdMain.SetCellValue(CPayName2, i, .PayName2)
+                    grdMain.SetCellValue(CDate2, i, .Date2)
+                    If IsValidPayName(.PayName3) Then grdMain.SetCellValue(CPayName3, i, .PayName3)
+                    grdMain.SetCellValue(CDate3, i, .Date3)
 
                 End If
             End With
@@ -884,11 +884,11 @@ Public Class frmPCUPDT
             ' Same grid-to-record copy as in Refresh and Set Defaults. Dates that cannot be parsed
             ' are saved as ZERO_DATE, and a pay name cell left unset reads as a blank name.
             For rPosition = 0 To grdMain.RowCount - 1
-                Dim tmpDis As String = Mid(CType(grdMain.GetCellValue(0, rPosition), String), 1, 2)
-                Dim tmpPayName1 As String = Convert.ToString(grdMain.GetCellValue(1, rPosition)).PadRight(6, " ")
+                Dim tmpDis As String = Mid(CType(grdMain.GetCellValue(CDistrict, rPosition), String), 1, 2)
+                Dim tmpPayName1 As String = Convert.ToString(grdMain.GetCellValue(CPayName1, rPosition)).PadRight(6, " ")
                 Dim tmpDate1S As String = ""
                 Try
-                    tmpDate1S = CType(grdMain.GetCellValue(2, rPosition), String)
+                    tmpDate1S = CType(grdMain.GetCellValue(CDate1, rPosition), String)
                 Catch ex As Exception
 
                 End Try
@@ -898,10 +898,10 @@ Public Class frmPCUPDT
                 Catch ex As Exception
 
                 End Try
-                Dim tmpPayName2 As String = Convert.ToString(grdMain.GetCellValue(3, rPosition)).PadRight(6, " ")
+                Dim tmpPayName2 As String = Convert.ToString(grdMain.GetCellValue(CPayName2, rPosition)).PadRight(6, " ")
                 Dim tmpDate2S As String = ""
                 Try
-                    tmpDate2S = CType(grdMain.GetCellValue(4, rPosition), String)
+                    tmpDate2S = CType(grdMain.GetCellValue(CDate2, rPosition), String)
                 Catch ex As Exception
 
                 End Try
@@ -911,10 +911,10 @@ Public Class frmPCUPDT
                 Catch ex As Exception
 
                 End Try
-                Dim tmpPayName3 As String = Convert.ToString(grdMain.GetCellValue(5, rPosition)).PadRight(6, " ")
+                Dim tmpPayName3 As String = Convert.ToString(grdMain.GetCellValue(CPayName3, rPosition)).PadRight(6, " ")
                 Dim tmpDate3S As String = ""
                 Try
-                    tmpDate3S = CType(grdMain.GetCellValue(6, rPosition), String)
+                    tmpDate3S = CType(grdMain.GetCellValue(CDate3, rPosition), String)
                 Catch ex As Exception
 
                 End Try
@@ -1031,13 +1031,13 @@ Public Class frmPCUPDT
                         grdMain.AddRow()
                         grdRowPtr += 1
 
-                        grdMain.SetCellValue(0, grdRowPtr, .District & " - " & .Name)
-                        If IsValidPayName(.PayName1) Then grdMain.SetCellValue(1, grdRowPtr, .PayName1)
-                        grdMain.SetCellValue(2, grdRowPtr, .Date1)
-                        If IsValidPayName(.PayName2) Then grdMain.SetCellValue(3, grdRowPtr, .PayName2)
-                        grdMain.SetCellValue(4, grdRowPtr, .Date2)
-                        If IsValidPayName(.PayName3) Then grdMain.SetCellValue(5, grdRowPtr, .PayName3)
-                        grdMain.SetCellValue(6, grdRowPtr, .Date3)
+                        grdMain.SetCellValue(CDistrict, grdRowPtr, .District & " - " & .Name)
+                        If IsValidPayName(.PayName1) Then grdMain.SetCellValue(CPayName1, grdRowPtr, .PayName1)
+                        grdMain.SetCellValue(CDate1, grdRowPtr, .Date1)
+                        If IsValidPayName(.PayName2) Then grdMain.SetCellValue(CPayName2, grdRowPtr, .PayName2)
+                        grdMain.SetCellValue(CDate2, grdRowPtr, .Date2)
+                        If IsValidPayName(.PayName3) Then grdMain.SetCellValue(CPayName3, grdRowPtr, .PayName3)
+                        grdMain.SetCellValue(CDate3, grdRowPtr, .Date3)
 
                     End If
                 End With
@@ -1112,8 +1112,8 @@ Public Class frmPCUPDT
 #Region "Form items"
 #Region "Form Globals"
     ''' <summary>
-    ''' Grid column positions. The hard-coded indices 0–6 in the row copy loops and in SetCellValue
-    ''' calls depend on this order, as does the column order built in FormatMainGrid.
+    ''' Grid column positions. The row copy loops and the SetCellValue calls use them, and the
+    ''' column order built in FormatMainGrid has to match them.
     ''' </summary>
     Private Const CDistrict As Integer = 0
     Private Const CPayName1 As Integer = 1
@@ -1294,8 +1294,8 @@ Public Class frmPCUPDT
             _PayName1Col.ValueMember = "Value"
 
             .Columns.Add(_PayName1Col)
-            .Columns(1).Name = "PayName1"
-            .Columns(1).HeaderText = "Pay Name"
+            .Columns(CPayName1).Name = "PayName1"
+            .Columns(CPayName1).HeaderText = "Pay Name"
             .Columns.Item("PayName1").Width = 90
             .Columns.Item("PayName1").ReadOnly = False
             .Columns.Item("PayName1").Visible = True
@@ -1306,7 +1306,7 @@ Public Class frmPCUPDT
             _quick1Col.Name = "Date1"
 
             .Columns.Add(_quick1Col)
-            .Columns(2).Name = "Date1"
+            .Columns(CDate1).Name = "Date1"
             .Columns.Item("Date1").HeaderText = "Date"
             .Columns.Item("Date1").Width = 100
             .Columns.Item("Date1").ReadOnly = False
@@ -1319,8 +1319,8 @@ Public Class frmPCUPDT
             _PayName2Col.ValueMember = "Value"
 
             .Columns.Add(_PayName2Col)
-            .Columns(3).Name = "PayName2"
-            .Columns(3).HeaderText = "Pay Name"
+            .Columns(CPayName2).Name = "PayName2"
+            .Columns(CPayName2).HeaderText = "Pay Name"
             .Columns.Item("PayName2").Width = 90
             .Columns.Item("PayName2").ReadOnly = False
             .Columns.Item("PayName2").Visible = True
@@ -1331,7 +1331,7 @@ Public Class frmPCUPDT
             _quick2Col.Name = "Date2"
 
             .Columns.Add(_quick2Col)
-            .Columns(4).Name = "Date2"
+            .Columns(CDate2).Name = "Date2"
             .Columns.Item("Date2").HeaderText = "Date"
             .Columns.Item("Date2").Width = 100
             .Columns.Item("Date2").ReadOnly = False
@@ -1344,8 +1344,8 @@ Public Class frmPCUPDT
             _PayName3Col.ValueMember = "Value"
 
             .Columns.Add(_PayName3Col)
-            .Columns(5).Name = "PayName3"
-            .Columns(5).HeaderText = "Pay Name"
+            .Columns(CPayName3).Name = "PayName3"
+            .Columns(CPayName3).HeaderText = "Pay Name"
             .Columns.Item("PayName3").Width = 90
             .Columns.Item("PayName3").ReadOnly = False
             .Columns.Item("PayName3").Visible = True
@@ -1356,7 +1356,7 @@ Public Class frmPCUPDT
             _quick3Col.Name = "Date3"
 
             .Columns.Add(_quick3Col)
-            .Columns(6).Name = "Date3"
+            .Columns(CDate3).Name = "Date3"
             .Columns.Item("Date3").HeaderText = "Date"
             .Columns.Item("Date3").Width = 100
             .Columns.Item("Date3").ReadOnly = False
