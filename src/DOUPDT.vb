@@ -72,8 +72,6 @@ Public Class DOUPDT
     End Property
 
     Private Sub UpdateDone(ByVal sender As Object, ByRef MH As TELTANORSystem.TELTANORNetBase.TELTANORSocketProxy.MessageHeaderNET, ByVal strInfo As String, ByVal ServerReqStatus As TELTANORSystem.TELTANORNetBase.TELTANORSocketProxy.ServerRequestStatus)
-        Dim Answer As Integer
-
         ' Each request adds these handlers again, so they must be removed here or the next reply
         ' would reach this method twice.
         RemoveHandler EntryPoint._SCB.NotifyReceiveComplete, AddressOf UpdateDone
@@ -86,7 +84,7 @@ Public Class DOUPDT
         Select Case MH.strStatus
             Case "04", "05", "06"
                 ' DBase Error or TELTANOR Error occurred
-                Answer = MsgBox("Problem encountered with record update." & vbCrLf & _
+                MsgBox("Problem encountered with record update." & vbCrLf & _
                                  "The server returned the following message: " & strInfo, MsgBoxStyle.Exclamation, ApplicationFriendlyName & " - Operation Failed")
                 _IsUpdating = False
                 EntryPoint._mainForm.DisplayStatus("")
@@ -173,7 +171,6 @@ Public Class DOUPDT
 
     Protected Friend Sub Update(ByRef UpdateSocket As TELTANORSystem.TELTANORNetBase.TELTANORSocketProxy, ByVal nde As TELTANORSystem.Databases.PERPAY.M_FIELD_DEF)
         Dim strRec As String
-        Dim strTmp As String
         Dim lngLen As Integer
 
         ' The server expects a fixed-length record. For example, with a length of 10, "ABC" is
@@ -189,9 +186,7 @@ Public Class DOUPDT
         EntryPoint._mainForm.DisplayStatus("Processing DOUPDT Update")
         ShowProgress(ApplicationFriendlyName, "Processing DOUPDT", 1, True, False, 0)
 
-        strTmp = nde.AsString(EntryPoint._MySocketProxy.ServerDataType) & Space(lngLen)
-
-        strRec = Left(strTmp, lngLen)
+        strRec = Left(nde.AsString(EntryPoint._MySocketProxy.ServerDataType) & Space(lngLen), lngLen)
 
         UpdateSocket.SendCommand(New TELTANORDataStructures.ServerCommandInfo(UpdateSocket.TaskInfo, "03", "02", "00", "Y", strRec))
         ' The caller is blocked while messages are pumped, until UpdateDone, HandleTimeout or

@@ -119,8 +119,6 @@ Imports TELTANORSystem.Databases.PERPAY
                 i += 1
                 ReDim Preserve B(i - 1) 'don't worry, just do it
 
-                'just for reference
-                Call Mid(A(k), j, L)
                 B(i - 1) = Mid(A(k), j, L)
                 j += L
             Next m
@@ -287,7 +285,6 @@ Imports TELTANORSystem.Databases.PERPAY
     End Sub
     Protected Friend Sub Update(ByRef UpdateSocket As TELTANORSocketProxy, ByVal opt As TELTANORSystem.Databases.PERPAY.PROG_OPTION)
         '//this sub sends the update request for OPUPDT to the server.
-        Dim OPTSize As Integer = TELTANORSystem.Databases.PERPAY.PROG_OPTION.GetSize(_MySocketProxy.ServerDataType) '//get data size for opt
         ' The handlers are attached before the command is sent, so a fast reply is not missed.
         AddHandler _SCB.NotifyReceiveComplete, AddressOf UpdateDone
         AddHandler _SCB.NotifyServerTimeout, AddressOf HandleTimeout
@@ -316,7 +313,6 @@ Imports TELTANORSystem.Databases.PERPAY
     End Sub
     Protected Friend Sub Delete(ByRef DeleteSocket As TELTANORSocketProxy, ByVal opt As TELTANORSystem.Databases.PERPAY.PROG_OPTION)
         '//this sub sends the command to inactivate a given Program Option record.
-        Dim OPTSize As Integer = TELTANORSystem.Databases.PERPAY.PROG_OPTION.GetSize(_MySocketProxy.ServerDataType)
         AddHandler _SCB.NotifyReceiveComplete, AddressOf DeleteDone
         AddHandler _SCB.NotifyServerTimeout, AddressOf HandleTimeout
         AddHandler _SCB.NotifyErrorInfo, AddressOf HandleError
@@ -407,7 +403,7 @@ Imports TELTANORSystem.Databases.PERPAY
                 _IsProcessing = False
                 RaiseEvent NotifyGetAllRecordsDone()
             Case Else
-                Dim RecLen As Integer = (TELTANORSystem.Databases.PERPAY.PROG_OPTION.GetSize(_MySocketProxy.ServerDataType))
+                Dim RecLen As Integer = TELTANORSystem.Databases.PERPAY.PROG_OPTION.GetSize(_MySocketProxy.ServerDataType)
                 Dim tempStringArray() As String = _SCB.Records '//This is an array of strings
 
                 '//based on the requestinfo(..receiveinfo as string) from server, parse data accordingly 
@@ -432,7 +428,7 @@ Imports TELTANORSystem.Databases.PERPAY
                                 ' When FromString throws, OPUPDTRec keeps the record from the
                                 ' previous pass (or the one built at 372), so its key repeats and
                                 ' the Add below throws and is skipped.
-                                bigpackage.OPUPDTRec = bigpackage.OPUPDTRec.FromString((incomingTable(iterator)), _MySocketProxy.ServerDataType)
+                                bigpackage.OPUPDTRec = bigpackage.OPUPDTRec.FromString(incomingTable(iterator), _MySocketProxy.ServerDataType)
                             Catch
                             End Try
 
@@ -441,11 +437,11 @@ Imports TELTANORSystem.Databases.PERPAY
                             ' district with "PCTL" in characters 3 to 6 (for example "XXPCTL"),
                             ' and district "00" with "V0" followed by four digits (for example
                             ' "V01234").
-                            Dim NotOPT = True
+                            Dim KeepRecord = True
                             Try
                                 If bigpackage.OPUPDTRec.DiNo.ToString = "00" Then
                                     If Mid(bigpackage.OPUPDTRec.ProgName.ToString, 1, 2) = "W2" Then
-                                        NotOPT = False
+                                        KeepRecord = False
                                     End If
                                 End If
                             Catch e As Exception
@@ -453,7 +449,7 @@ Imports TELTANORSystem.Databases.PERPAY
                             End Try
                             Try
                                 If Mid(bigpackage.OPUPDTRec.ProgName.ToString, 3, 4) = "PCTL" Then
-                                    NotOPT = False
+                                    KeepRecord = False
                                 End If
                             Catch e As Exception
 
@@ -465,7 +461,7 @@ Imports TELTANORSystem.Databases.PERPAY
                                             If IsNumeric(Mid(bigpackage.OPUPDTRec.ProgName.ToString, 4, 1)) Then
                                                 If IsNumeric(Mid(bigpackage.OPUPDTRec.ProgName.ToString, 5, 1)) Then
                                                     If IsNumeric(Mid(bigpackage.OPUPDTRec.ProgName.ToString, 6, 1)) Then
-                                                        NotOPT = False
+                                                        KeepRecord = False
                                                     End If
                                                 End If
                                             End If
@@ -478,7 +474,7 @@ Imports TELTANORSystem.Databases.PERPAY
 
                             End Try
                             Try
-                                If NotOPT Then
+                                If KeepRecord Then
                                     ' The key is DiNo followed by ProgName and the value is the
                                     ' ParmData text. Hashtable.Add throws on a duplicate key,
                                     ' which is caught, so the first record with a given key wins.

@@ -38,7 +38,7 @@ Public Class frmOPUPDT
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        PeformStartupChores()
+        PerformStartupChores()
     End Sub
 
     Public Sub New(ByVal caller As Object, ByVal reportReq As Request)
@@ -48,7 +48,7 @@ Public Class frmOPUPDT
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        PeformStartupChores()
+        PerformStartupChores()
     End Sub
 
 #End Region
@@ -96,7 +96,7 @@ Public Class frmOPUPDT
             qtxtParmData.Text = ""
         End If
     End Sub
-    Private Sub PeformStartupChores()
+    Private Sub PerformStartupChores()
         'Call the routine to set the toolbar and menus
         SetupToolbarAndMenus()
 
@@ -135,8 +135,8 @@ Public Class frmOPUPDT
         'load the combo box for the caller
         valEnum = _ProgOptsHash.Keys.GetEnumerator()
         While valEnum.MoveNext()
-            Dim vendor As String = valEnum.Current
-            cboProgName.Items.Add(vendor.ToString())
+            Dim item As String = valEnum.Current
+            cboProgName.Items.Add(item.ToString())
         End While
         cboProgName.Sorted = True
         'Set the dirty fields flag to false to avoid any record update saving
@@ -416,8 +416,8 @@ Public Class frmOPUPDT
         'load the combo box for the caller
         Dim valEnum As Collections.IEnumerator = _ProgOptsHash.Keys.GetEnumerator()
         While valEnum.MoveNext()
-            Dim vendor As String = valEnum.Current
-            cboProgName.Items.Add(vendor.ToString())
+            Dim item As String = valEnum.Current
+            cboProgName.Items.Add(item.ToString())
         End While
         cboProgName.Sorted = True
 

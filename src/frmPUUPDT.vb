@@ -20,7 +20,7 @@ Public Class frmPUUPDT
         ' This call is required by the designer.
         InitializeComponent()
         ' Startup runs after InitializeComponent because it sets up the designer's controls.
-        PeformStartupChores()
+        PerformStartupChores()
         ' Add any initialization after the InitializeComponent() call.
 
     End Sub
@@ -30,7 +30,7 @@ Public Class frmPUUPDT
 
         ' This call is required by the designer.
         InitializeComponent()
-        PeformStartupChores()
+        PerformStartupChores()
         ' Add any initialization after the InitializeComponent() call.
 
     End Sub
@@ -60,13 +60,13 @@ Public Class frmPUUPDT
 
     End Sub
 
-    Private Sub PeformStartupChores()
+    Private Sub PerformStartupChores()
         SetupToolbarAndMenus()
 
 
         ' DisplayStatus goes through SSManager, so no status message can be shown before this line
         ' runs.
-        _SSManager = New TELTANORStatusStripManager(CType(Me, System.Windows.Forms.Form))
+        _SSManager = New TELTANORStatusStripManager(Me)
         _SSManager.SetUpStatusStrips(True, True, True, False, False, False, True, True, True, _
                TELTANOREnumerations.TELTANORStatusStripMode.Normal, TELTANOREnumerations.DATA_FORM_MODE.READY_FORM_MODE)
 
@@ -367,7 +367,7 @@ Public Class frmPUUPDT
 
             Case "tsbPrintForm", "tsmPrintForm"
 
-                TELTANORFormPrinter.PrintForm(CType(Me, System.Windows.Forms.Form), True, True)
+                TELTANORFormPrinter.PrintForm(Me, True, True)
         End Select
     End Sub
 
