@@ -20,7 +20,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
     ''' <summary>
     ''' Holds the code counts the server returns for one district.
     ''' </summary>
-    Private Class PostionControlInfo
+    Private Class PayrollCodeInfo
         Public District As String
         Public FromCodes As Integer
         Public ToCodes As Integer
@@ -46,7 +46,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             Overlapping = CType(Mid(HoldRec, 12, 4), Integer)
         End Sub
     End Class
-    Private _HoldReturnValues() As PostionControlInfo
+    Private _HoldReturnValues() As PayrollCodeInfo
 
 
     ''' <summary>
@@ -643,22 +643,22 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             If Not _DBErrorSuccess Then Return
 
             'current district must be between those values
-            For Each PostionData As PostionControlInfo In _HoldReturnValues
-                Dim sDistName As String = _DistrictRecord.Item(PostionData.District)
+            For Each CodeInfo As PayrollCodeInfo In _HoldReturnValues
+                Dim sDistName As String = _DistrictRecord.Item(CodeInfo.District)
                 sDistName = sDistName.Replace("'", "''")
                 Dim TempWhere As String = "gDistrict = '" & sDistName & "'"
                 Dim DistDuplicates As Integer = (New DataView(_GridData_DataTable, TempWhere, "gDistrict", DataViewRowState.CurrentRows)).Count
-                If DistDuplicates = 0 AndAlso _DistrictRecord.HasDistrictAccess(PostionData.District) Then
+                If DistDuplicates = 0 AndAlso _DistrictRecord.HasDistrictAccess(CodeInfo.District) Then
                     Dim NewRow = _GridData_DataTable.NewRow()
-                    NewRow.Item("gDistrict") = _DistrictRecord.Item(PostionData.District)
+                    NewRow.Item("gDistrict") = _DistrictRecord.Item(CodeInfo.District)
                     'get data saved as range district
-                    NewRow.Item("gNo") = PostionData.District.PadLeft(3, "0")
+                    NewRow.Item("gNo") = CodeInfo.District.PadLeft(3, "0")
                     NewRow.Item("gFromFY") = cboFromFY.SelectedValue.ToString
                     NewRow.Item("gToFY") = cboToFY.SelectedValue.ToString
                     NewRow.Item("gOption") = ""
-                    NewRow.Item("gFromCodes") = PostionData.FromCodes
-                    NewRow.Item("gToCodes") = PostionData.ToCodes
-                    NewRow.Item("gOverlapping") = PostionData.Overlapping
+                    NewRow.Item("gFromCodes") = CodeInfo.FromCodes
+                    NewRow.Item("gToCodes") = CodeInfo.ToCodes
+                    NewRow.Item("gOverlapping") = CodeInfo.Overlapping
                     NewRow.Item("gLookup") = "Duplicates"
                     NewRow.Item("gLookupAll") = "All"
                     _GridData_DataTable.Rows.Add(NewRow)
@@ -859,19 +859,19 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
 
 
             If _DBErrorSuccess Then
-                For Each PostionData As PostionControlInfo In _HoldReturnValues
+                For Each CodeInfo As PayrollCodeInfo In _HoldReturnValues
                     ' Districts without access are dropped here even if they were in the grid
                     ' before.
-                    If _DistrictRecord.HasDistrictAccess(PostionData.District) Then
+                    If _DistrictRecord.HasDistrictAccess(CodeInfo.District) Then
                         Dim NewRow = _GridData_DataTable.NewRow()
-                        NewRow.Item("gDistrict") = _DistrictRecord.Item(PostionData.District)
-                        NewRow.Item("gNo") = PostionData.District.PadLeft(3, "0")
+                        NewRow.Item("gDistrict") = _DistrictRecord.Item(CodeInfo.District)
+                        NewRow.Item("gNo") = CodeInfo.District.PadLeft(3, "0")
                         NewRow.Item("gFromFY") = cboFromFY.SelectedValue.ToString
                         NewRow.Item("gToFY") = cboToFY.SelectedValue.ToString
                         NewRow.Item("gOption") = ""
-                        NewRow.Item("gFromCodes") = PostionData.FromCodes
-                        NewRow.Item("gToCodes") = PostionData.ToCodes
-                        NewRow.Item("gOverlapping") = PostionData.Overlapping
+                        NewRow.Item("gFromCodes") = CodeInfo.FromCodes
+                        NewRow.Item("gToCodes") = CodeInfo.ToCodes
+                        NewRow.Item("gOverlapping") = CodeInfo.Overlapping
                         NewRow.Item("gLookup") = "Duplicates"
                         NewRow.Item("gLookupAll") = "All"
                         _GridData_DataTable.Rows.Add(NewRow)
@@ -1405,7 +1405,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
                             Do While LocationPointer < strInfo.Length
                                 _NumOfRecsReturned += 1
                                 ReDim Preserve _HoldReturnValues(_NumOfRecsReturned)
-                                _HoldReturnValues(_NumOfRecsReturned) = New PostionControlInfo()
+                                _HoldReturnValues(_NumOfRecsReturned) = New PayrollCodeInfo()
                                 _HoldReturnValues(_NumOfRecsReturned).FromString(Mid(strInfo, LocationPointer, RecLength))
                                 LocationPointer = LocationPointer + RecLength
                             Loop
