@@ -109,7 +109,7 @@ Public Class frmPBCOPY
         End Function
     End Class
 
-    Private Class PostionControlInfo
+    Private Class PositionControlInfo
         Public District As String = ""
         Public FromCodes As Integer = 0
         Public ToCodes As Integer = 0
@@ -173,7 +173,7 @@ Public Class frmPBCOPY
     Private _DBErrorMessage As String = ""
     Private _DBErrorSuccess As Boolean = True
     Private _NumOfRecsReturned As Integer = -1
-    Private _HoldReturnValues() As PostionControlInfo
+    Private _HoldReturnValues() As PositionControlInfo
     Private _HoldSaveInfo() As SaveInformation
     Private _ScreenTitle As String = ""
 
@@ -1807,7 +1807,7 @@ Public Class frmPBCOPY
                                 _NumOfRecsReturned += 1
 
                                 ReDim Preserve _HoldReturnValues(_NumOfRecsReturned)
-                                _HoldReturnValues(_NumOfRecsReturned) = New PostionControlInfo
+                                _HoldReturnValues(_NumOfRecsReturned) = New PositionControlInfo
                                 _HoldReturnValues(_NumOfRecsReturned).FromString(Mid(strInfo, BeginIdx, DataLen))
                                 BeginIdx += DataLen
                             End While
