@@ -400,7 +400,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             ' Column 8 is the "Duplicates" lookup and column 9 the "All" lookup, matching CLookup
             ' and CLookupAll. Dragging columns changes only DisplayIndex, so these indexes hold
             ' even though column reordering is allowed.
-            If grdMain.ColIndex = grdMain.Columns(8).Index Then
+            If grdMain.ColIndex = grdMain.Columns(CLookup).Index Then
                 Try
                     If Me.Cursor = Cursors.WaitCursor Then Return
                     Me.Cursor = Cursors.WaitCursor
@@ -411,7 +411,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
                     Me.Cursor = Cursors.Default
                 End Try
             End If
-            If grdMain.ColIndex = grdMain.Columns(9).Index Then
+            If grdMain.ColIndex = grdMain.Columns(CLookupAll).Index Then
                 Try
                     If Me.Cursor = Cursors.WaitCursor Then Return
                     Me.Cursor = Cursors.WaitCursor
@@ -426,7 +426,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
         End If
     End Sub
     Private Sub grdMain_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles grdMain.MouseClick
-        If grdMain.ColIndex = grdMain.Columns(8).Index Then
+        If grdMain.ColIndex = grdMain.Columns(CLookup).Index Then
             Try
                 If Me.Cursor = Cursors.WaitCursor Then Return
                 Me.Cursor = Cursors.WaitCursor
@@ -437,7 +437,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
                 Me.Cursor = Cursors.Default
             End Try
         End If
-        If grdMain.ColIndex = grdMain.Columns(9).Index Then
+        If grdMain.ColIndex = grdMain.Columns(CLookupAll).Index Then
             Try
                 If Me.Cursor = Cursors.WaitCursor Then Return
                 Me.Cursor = Cursors.WaitCursor

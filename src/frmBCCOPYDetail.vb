@@ -578,8 +578,8 @@ Public Class frmBCCOPYDetail
             .RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
 
             .Columns.Add(_FYFromCol)
-            .Columns(0).Name = "FromYear"
-            .Columns(0).HeaderText = "FY " & _FromFY
+            .Columns(CFYFrom).Name = "FromYear"
+            .Columns(CFYFrom).HeaderText = "FY " & _FromFY
             .Columns("FromYear").Width = 70
             .Columns("FromYear").ReadOnly = False
             .Columns("FromYear").Visible = True
@@ -588,8 +588,8 @@ Public Class frmBCCOPYDetail
             .Columns("FromYear").DataPropertyName = "FromYear"
 
             .Columns.Add(_FYToCol)
-            .Columns(1).Name = "ToYear"
-            .Columns(1).HeaderText = "FY " & _ToFY
+            .Columns(CFYTo).Name = "ToYear"
+            .Columns(CFYTo).HeaderText = "FY " & _ToFY
             .Columns("ToYear").Width = 70
             .Columns("ToYear").ReadOnly = False
             .Columns("ToYear").Visible = True

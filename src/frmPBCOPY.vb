@@ -638,7 +638,7 @@ Public Class frmPBCOPY
                     Try
                         ' Cell 3 is the from-year count column (CFromCodes). A blank or
                         ' non-numeric count counts as 0.
-                        iAllOptions = CInt(grdMain.GetCellValue(3, grdMain.GetCurrentRow))
+                        iAllOptions = CInt(grdMain.GetCellValue(CFromCodes, grdMain.GetCurrentRow))
                     Catch ex As Exception
 
                     End Try
@@ -1201,17 +1201,17 @@ Public Class frmPBCOPY
             Try
                 ' Cells 1, 2 and 4 are the district number, from year and to year (CNo, CFromFY,
                 ' CToFY). A cell that cannot be read is passed as "".
-                selectdBonuscode = grdMain.GetCellValue(1, grdMain.GetCurrentRow()).ToString
+                selectdBonuscode = grdMain.GetCellValue(CNo, grdMain.GetCurrentRow()).ToString
             Catch ex As Exception
             End Try
             Dim fromFY As String = ""
             Try
-                fromFY = grdMain.GetCellValue(2, grdMain.GetCurrentRow()).ToString
+                fromFY = grdMain.GetCellValue(CFromFY, grdMain.GetCurrentRow()).ToString
             Catch ex As Exception
             End Try
             Dim ToFY As String = ""
             Try
-                ToFY = grdMain.GetCellValue(4, grdMain.GetCurrentRow()).ToString
+                ToFY = grdMain.GetCellValue(CToFY, grdMain.GetCurrentRow()).ToString
             Catch ex As Exception
             End Try
 
