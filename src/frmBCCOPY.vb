@@ -159,9 +159,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             Dim LoadRec As New BonusCodeSaveBuffer
             Dim LastDist As Integer = -1
             With LoadRec
-                Dim RowCount As Integer = 0
                 For Each row As DataRow In _GridData_DataTable.Rows
-                    RowCount = RowCount + 1
                     Dim TestValue As String = ""
                     Try
                         TestValue = row.Item("gOption").ToString.Trim
@@ -811,7 +809,6 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             If Me.Cursor = Cursors.WaitCursor Then Return
             Me.Cursor = Cursors.WaitCursor
 
-            Dim width As Integer = Me.Width()
             CloseForm(Me)
         Catch ex As Exception
         Finally
@@ -1379,7 +1376,6 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
         ' Replies for other commands arrive through the same notification, so only command 08
         ' option 01 is handled here.
         If MH.strCmd = "08" And MH.strOption = "01" Then
-            Dim Rec_Size As Integer = CType(MH.strRec_Size, Integer)
             Dim Num_Recs As Integer = CType(MH.strNum_Recs, Integer)
             Select Case MH.strStatus
                 ' Status "01" starts a new result. The record index goes back to -1 and the old
@@ -1474,7 +1470,6 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
 
         ' Filters on option 03 so lookup replies are never parsed as save results.
         If MH.strCmd = "08" And MH.strOption = "03" Then
-            Dim Rec_Size As Integer = CType(MH.strRec_Size, Integer)
             Dim Num_Recs As Integer = CType(MH.strNum_Recs, Integer)
             Select Case MH.strStatus
                 ' Same status sequence as the lookup: "01" resets, "02" appends 117-character

@@ -283,9 +283,7 @@ Public Class frmPBCOPY
             Dim DistIdx As Integer = -1
 
             With dtb
-                Dim i As Integer = 0
                 For Each Row As DataRow In _GridData_DataTable.Rows
-                    i += 1
                     Dim Option1 As String = ""
                     ' A row whose option cannot be read, such as one marked Deleted, is treated as
                     ' having no option and is skipped.
@@ -1119,7 +1117,6 @@ Public Class frmPBCOPY
         Try
             If Me.Cursor = Cursors.WaitCursor Then Exit Sub
             Me.Cursor = Cursors.WaitCursor
-            Dim formwidth As Integer = Me.Width
             Me.CloseForm(Me)
 
             Return
@@ -1768,7 +1765,6 @@ Public Class frmPBCOPY
         ' The callback object is shared, so this only acts on replies to command 07 option 01;
         ' option 03 replies belong to the save.
         If MH.strCmd = "07" And MH.strOption = "01" Then
-            Dim intRecSizeReceived As Integer = CInt(MH.strRec_Size)
             Dim intNumberRecsReceived As Integer = CInt(MH.strNum_Recs)
             Dim strFunctionStatus As String = MH.strStatus
             Select Case strFunctionStatus
@@ -1901,7 +1897,6 @@ Public Class frmPBCOPY
 
         ' Only replies to command 07 option 03, the save request, are taken here.
         If MH.strCmd = "07" And MH.strOption = "03" Then
-            Dim intRecSizeReceived As Integer = CInt(MH.strRec_Size)
             Dim intNumberRecsReceived As Integer = CInt(MH.strNum_Recs)
             Dim strFunctionStatus As String = MH.strStatus
             Select Case strFunctionStatus
