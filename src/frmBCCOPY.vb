@@ -890,17 +890,17 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
         Try
             Dim Dist As String = ""
             Try
-                Dist = CType(grdMain.GetCellValue(CNo, grdMain.GetCurrentRow), String).ToString
+                Dist = grdMain.GetCellValue(CNo, grdMain.GetCurrentRow).ToString
             Catch ex As Exception
             End Try
             Dim FromFY As String = ""
             Try
-                FromFY = CType(grdMain.GetCellValue(CFromFY, grdMain.GetCurrentRow), String).ToString
+                FromFY = grdMain.GetCellValue(CFromFY, grdMain.GetCurrentRow).ToString
             Catch ex As Exception
             End Try
             Dim ToFY As String = ""
             Try
-                ToFY = CType(grdMain.GetCellValue(CToFY, grdMain.GetCurrentRow), String).ToString
+                ToFY = grdMain.GetCellValue(CToFY, grdMain.GetCurrentRow).ToString
             Catch ex As Exception
             End Try
 

@@ -296,8 +296,8 @@ Public Class frmPBCOPY
                         DistIdx += 1
                         ' Both years come from the combos, which are locked while rows exist, so
                         ' they match the years used to load the counts.
-                        .FromFY = CStr(cboFromFY.SelectedValue.ToString)
-                        .ToFY = CStr(cboToFY.SelectedValue.ToString)
+                        .FromFY = cboFromFY.SelectedValue.ToString
+                        .ToFY = cboToFY.SelectedValue.ToString
                         ReDim Preserve .Districts(DistIdx)
                         .Districts(DistIdx) = New BonusCodeSaveBuffer.DistrictData
                         With .Districts(DistIdx)

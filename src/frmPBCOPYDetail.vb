@@ -1050,18 +1050,18 @@ Public Class frmPBCOPYDetail
     ''' </summary>
     Private Sub SetupIcons()
         mnuReturnMain.ToolTipText = "Close [F12]"
-        mnuReturnMain.Image = CType(GetTELTANORIcon("icoEXITS24").ToBitmap, Image)
+        mnuReturnMain.Image = GetTELTANORIcon("icoEXITS24").ToBitmap
         mnuPrint.ToolTipText = "Print this Form [F11]"
-        mnuPrint.Image = CType(GetTELTANORIcon("icoPRINTSCREEN24").ToBitmap, Image)
-        mnuGridOutput.Image = CType(GetTELTANORIcon("icoTABLE24").ToBitmap, Image)
+        mnuPrint.Image = GetTELTANORIcon("icoPRINTSCREEN24").ToBitmap
+        mnuGridOutput.Image = GetTELTANORIcon("icoTABLE24").ToBitmap
         tsbReturnMain.ToolTipText = "Close [F12]"
-        tsbReturnMain.Image = CType(GetTELTANORIcon("icoEXITS24").ToBitmap, Image)
+        tsbReturnMain.Image = GetTELTANORIcon("icoEXITS24").ToBitmap
         tsbPrintScreen.ToolTipText = "Print this Form [F11]"
-        tsbPrintScreen.Image = CType(GetTELTANORIcon("icoPRINTSCREEN24").ToBitmap, Image)
+        tsbPrintScreen.Image = GetTELTANORIcon("icoPRINTSCREEN24").ToBitmap
         tsbGridOutput.ToolTipText = "Grid Output [Shift + F11]"
-        tsbGridOutput.Image = CType(GetTELTANORIcon("icoTABLE24").ToBitmap, Image)
+        tsbGridOutput.Image = GetTELTANORIcon("icoTABLE24").ToBitmap
 
-        Me.Icon = (GetTELTANORIcon("icoQSSCHARTOFACCOUNTS24"))
+        Me.Icon = GetTELTANORIcon("icoQSSCHARTOFACCOUNTS24")
     End Sub
 
     ''' <summary>
