@@ -908,15 +908,14 @@ Public Class frmBCCOPYDetail
             _MySocket = _MySocketProxy
 
             _MySocket.TaskInfo = New ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-            Dim cmdInfo As New ServerCommandInfo(_MySocket.TaskInfo,
-                                                 "08",
-                                                 "02",
-                                                 "00",
-                                                 "N",
-                                                 SendString)
 
             With _MySocket
-                .CommandInfo = cmdInfo
+                .CommandInfo = New ServerCommandInfo(.TaskInfo,
+                                                     "08",
+                                                     "02",
+                                                     "00",
+                                                     "N",
+                                                     SendString)
                 .SendCommand(.TaskInfo, .CommandInfo)
             End With
         Catch ex As Exception

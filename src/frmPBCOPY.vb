@@ -1727,9 +1727,8 @@ Public Class frmPBCOPY
         Try
             _MySocket = EntryPoint._MySocketProxy
             _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-            Dim CommandInfo As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "01", "00", "N", sTranString)
             With _MySocket
-                .CommandInfo = CommandInfo
+                .CommandInfo = New TELTANORDataStructures.ServerCommandInfo(.TaskInfo, "07", "01", "00", "N", sTranString)
                 .SendCommand(.TaskInfo, .CommandInfo)
             End With
         Catch ex As Exception
@@ -1766,8 +1765,7 @@ Public Class frmPBCOPY
         ' option 03 replies belong to the save.
         If MH.strCmd = "07" And MH.strOption = "01" Then
             Dim intNumberRecsReceived As Integer = CInt(MH.strNum_Recs)
-            Dim strFunctionStatus As String = MH.strStatus
-            Select Case strFunctionStatus
+            Select Case MH.strStatus
                 Case "01"
                     'Begin a block of records
 
@@ -1863,9 +1861,8 @@ Public Class frmPBCOPY
         Try
             _MySocket = EntryPoint._MySocketProxy
             _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-            Dim CommandInfo As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "03", "00", "N", sTranString)
             With _MySocket
-                .CommandInfo = CommandInfo
+                .CommandInfo = New TELTANORDataStructures.ServerCommandInfo(.TaskInfo, "07", "03", "00", "N", sTranString)
                 .SendCommand(.TaskInfo, .CommandInfo)
             End With
         Catch ex As Exception
@@ -1898,8 +1895,7 @@ Public Class frmPBCOPY
         ' Only replies to command 07 option 03, the save request, are taken here.
         If MH.strCmd = "07" And MH.strOption = "03" Then
             Dim intNumberRecsReceived As Integer = CInt(MH.strNum_Recs)
-            Dim strFunctionStatus As String = MH.strStatus
-            Select Case strFunctionStatus
+            Select Case MH.strStatus
                 Case "01"
                     'Begin a block of records
 

@@ -1128,10 +1128,9 @@ Public Class frmPBCOPYDetail
         Try
             _MySocket = EntryPoint._MySocketProxy
             _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-            Dim MyCommand As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "02", "00", "N", strInfo)
 
             With _MySocket
-                .CommandInfo = MyCommand
+                .CommandInfo = New TELTANORDataStructures.ServerCommandInfo(.TaskInfo, "07", "02", "00", "N", strInfo)
                 .SendCommand(.TaskInfo, .CommandInfo)
             End With
         Catch ex As Exception
@@ -1780,10 +1779,9 @@ Public Class frmPBCOPYDetail
         Try
             _MySocket = EntryPoint._MySocketProxy
             _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("HRE", "HRMFMNT", "GENERAL")
-            Dim MyCommand As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "15", "01", "00", "N", "PB  001")
 
             With _MySocket
-                .CommandInfo = MyCommand
+                .CommandInfo = New TELTANORDataStructures.ServerCommandInfo(.TaskInfo, "15", "01", "00", "N", "PB  001")
                 .SendCommand(.TaskInfo, .CommandInfo)
             End With
         Catch ex As Exception
