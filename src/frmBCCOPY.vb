@@ -10,7 +10,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
     Private _SSManager As TELTANORStatusStripManager
     Private _OptionCol As New DataGridViewComboBoxColumn
     Private _LookupCol As New DataGridViewButtonColumn
-    Private _Lookup2Col As New DataGridViewButtonColumn
+    Private _LookupAllCol As New DataGridViewButtonColumn
 
     Private _MySocket As TELTANORSystem.TELTANORNetBase.TELTANORSocketProxy
     Private _DBErrorMessage As String = ""
@@ -1306,7 +1306,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             .Columns("Lookup").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
             .Columns("Lookup").DataPropertyName = "gLookup"
 
-            .Columns.Add(_Lookup2Col)
+            .Columns.Add(_LookupAllCol)
             .Columns(CLookupAll).Name = "LookupAll"
             .Columns(CLookupAll).HeaderText = "Lookup"
             .Columns("LookupAll").Width = 100

@@ -167,7 +167,7 @@ Public Class frmPBCOPY
 
     Private _OptionCol As New System.Windows.Forms.DataGridViewComboBoxColumn()
     Private _LookupCol As New System.Windows.Forms.DataGridViewButtonColumn()
-    Private _Lookup2Col As New System.Windows.Forms.DataGridViewButtonColumn()
+    Private _LookupAllCol As New System.Windows.Forms.DataGridViewButtonColumn()
 
     Private _MySocket As TELTANORNetBase.TELTANORSocketProxy
     Private _DBErrorMessage As String = ""
@@ -1683,7 +1683,7 @@ Public Class frmPBCOPY
             .Columns("Lookup").DataPropertyName = "gLookup"
 
             'Lookup all column
-            .Columns.Add(_Lookup2Col)
+            .Columns.Add(_LookupAllCol)
             .Columns(CLookupAll).Name = "LookupAll"
             .Columns(CLookupAll).HeaderText = "Lookup"
             .Columns("LookupAll").Width = 100
