@@ -630,7 +630,7 @@ Public Class frmPBCOPY
 
             If CurrCol = COption Then
                 Try
-                    Dim dr As DataGridViewComboBoxEditingControl = CType(e.Control, DataGridViewComboBoxEditingControl)
+                    Dim combo As DataGridViewComboBoxEditingControl = CType(e.Control, DataGridViewComboBoxEditingControl)
                     Dim iAllOptions As Integer = 0
 
                     Try
@@ -645,9 +645,9 @@ Public Class frmPBCOPY
                     ' codes gets every copy option. A district with none gets only "No copy",
                     ' matching the bulk buttons, which skip rows whose count is 0.
                     If iAllOptions > 0 Then
-                        dr.DataSource = _dtAllOptions
+                        combo.DataSource = _dtAllOptions
                     Else
-                        dr.DataSource = _dtOneOption
+                        combo.DataSource = _dtOneOption
                     End If
                 Catch ex As Exception
 
@@ -892,9 +892,9 @@ Public Class frmPBCOPY
             If Me.Cursor = Cursors.WaitCursor Then Exit Sub
             Me.Cursor = Cursors.WaitCursor
 
-            Dim Districtcode As String = EntryPoint._DistrictRecord(cboDistrict.SelectedValue.ToString)
+            Dim DistrictName As String = EntryPoint._DistrictRecord(cboDistrict.SelectedValue.ToString)
             For Each Row As DataRow In _GridData_DataTable.Rows
-                If Row.Item("gDistrict").ToString = Districtcode Then
+                If Row.Item("gDistrict").ToString = DistrictName Then
                     ' Exit For right after Delete is needed. A row still in the Added state is
                     ' removed from Rows at once, and continuing the For Each over a changed
                     ' collection would throw.
@@ -1194,11 +1194,11 @@ Public Class frmPBCOPY
 
     Private Sub LaunchLookup(Overlapping As Boolean)
         Try
-            Dim selectdBonuscode As String = ""
+            Dim selectedDistrict As String = ""
             Try
                 ' Cells 1, 2 and 4 are the district number, from year and to year (CNo, CFromFY,
                 ' CToFY). A cell that cannot be read is passed as "".
-                selectdBonuscode = grdMain.GetCellValue(CNo, grdMain.GetCurrentRow()).ToString
+                selectedDistrict = grdMain.GetCellValue(CNo, grdMain.GetCurrentRow()).ToString
             Catch ex As Exception
             End Try
             Dim fromFY As String = ""
@@ -1212,7 +1212,7 @@ Public Class frmPBCOPY
             Catch ex As Exception
             End Try
 
-            Dim dtl As New frmPBCOPYDetail(_ScreenTitle, selectdBonuscode, fromFY, ToFY, Overlapping)
+            Dim dtl As New frmPBCOPYDetail(_ScreenTitle, selectedDistrict, fromFY, ToFY, Overlapping)
             dtl.ShowDialog(Me)
             dtl.Dispose()
 
