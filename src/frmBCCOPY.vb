@@ -374,16 +374,16 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             Dim Column As Integer = grdMain.GetCurrentColumn
             If Column = COption Then
                 Try
-                    Dim ac As DataGridViewComboBoxEditingControl = e.Control
+                    Dim combo As DataGridViewComboBoxEditingControl = e.Control
                     Dim i As Integer = 0
                     Try
                         i = CType(grdMain.GetCellValue(CFromCodes, grdMain.GetCurrentRow), Integer)
                     Catch ex As Exception
                     End Try
                     If i > 0 Then
-                        ac.DataSource = _dtAllOptions
+                        combo.DataSource = _dtAllOptions
                     Else
-                        ac.DataSource = _dtOneOption
+                        combo.DataSource = _dtOneOption
                     End If
                 Catch ex As Exception
 
@@ -461,12 +461,12 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             ' not disturb the enumeration. Rows with no from-year codes keep their current option.
             Dim row() As DataRow = _GridData_DataTable.Select("TRUE", "", DataViewRowState.CurrentRows)
             For Each r As DataRow In row
-                Dim Col As Integer = 0
+                Dim FromCodes As Integer = 0
                 Try
-                    Col = CType(r.Item("gFromCodes"), Integer)
+                    FromCodes = CType(r.Item("gFromCodes"), Integer)
                 Catch ex As Exception
                 End Try
-                If Col > 0 Then
+                If FromCodes > 0 Then
                     r.Item("gOption") = "M"
                 End If
             Next
@@ -484,13 +484,13 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             DataTableForceChangedRowsToUpdate(_GridData_DataTable)
             Dim row() As DataRow = _GridData_DataTable.Select("TRUE", "", DataViewRowState.CurrentRows)
             For Each r As DataRow In row
-                Dim Col As Integer = 0
+                Dim FromCodes As Integer = 0
                 Try
-                    Col = CType(r.Item("gFromCodes"), Integer)
+                    FromCodes = CType(r.Item("gFromCodes"), Integer)
                 Catch ex As Exception
                 End Try
                 ' Same rule as Merge All: only rows with from-year codes get "O".
-                If Col > 0 Then
+                If FromCodes > 0 Then
                     r.Item("gOption") = "O"
                 End If
             Next
@@ -508,13 +508,13 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             DataTableForceChangedRowsToUpdate(_GridData_DataTable)
             Dim row() As DataRow = _GridData_DataTable.Select("TRUE", "", DataViewRowState.CurrentRows)
             For Each r As DataRow In row
-                Dim Col As Integer = 0
+                Dim FromCodes As Integer = 0
                 Try
-                    Col = CType(r.Item("gFromCodes"), Integer)
+                    FromCodes = CType(r.Item("gFromCodes"), Integer)
                 Catch ex As Exception
                 End Try
                 ' Same rule as Merge All: only rows with from-year codes get "R".
-                If Col > 0 Then
+                If FromCodes > 0 Then
                     r.Item("gOption") = "R"
                 End If
             Next
