@@ -967,18 +967,18 @@ Public Class frmBCCOPYDetail
         ' GetBonusCodeInfo. Any other reply leaves _IsProcessing set, so the wait loop keeps
         ' running until the right reply or a timeout arrives.
         If MH.strCmd = "08" And MH.strOption = "02" Then
-            Dim temp() As String = _SCB.Records
+            Dim Records() As String = _SCB.Records
             ' An empty first slot means the server returned no records. The flag is cleared so the
             ' wait ends, and _DBErrorSuccess stays False, so the call reports failure and the grid
             ' stays empty. A failure reply keeps the server's text as the error message.
-            If temp(LBound(temp)) Is Nothing Then
+            If Records(LBound(Records)) Is Nothing Then
                 'No records were returned
                 If MH.strStatus <> "03" Then _DBErrorMessage = strInfo
                 _IsProcessing = False
                 Exit Sub
             Else
                 ' The records are split by the record size given in the reply header.
-                Dim PassedRecords() As String = SplitRecords(temp, MH.strRec_Size)
+                Dim PassedRecords() As String = SplitRecords(Records, MH.strRec_Size)
                 'Process the records
                 Try
                     Select Case MH.strStatus
