@@ -1569,8 +1569,8 @@ Public Class frmPBCOPY
     Private Sub FormatMainGrid()
         With grdMain
             .AutoGenerateColumns = False
-            .GridFont = New Font("Courier New", 9, FontStyle.Regular, GraphicsUnit.Point, (0))
-            .HeaderFont = New Font("Courier New", 9, FontStyle.Regular, GraphicsUnit.Point, (0))
+            .GridFont = New Font("Courier New", 9, FontStyle.Regular, GraphicsUnit.Point, 0)
+            .HeaderFont = New Font("Courier New", 9, FontStyle.Regular, GraphicsUnit.Point, 0)
 
             .Editable = True
             .ReadOnly = False
