@@ -725,12 +725,12 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
 
                     'get data to be used for processing
                     NewRow.Item("gDistrict") = _DistrictRecord.Item(CType(r.Item("No"), String))
-                    NewRow.Item("gNo") = (CType(r.Item("No"), String)).PadLeft(3, "0")
+                    NewRow.Item("gNo") = CType(r.Item("No"), String).PadLeft(3, "0")
                     NewRow.Item("gFromFY") = cboFromFY.SelectedValue.ToString
                     NewRow.Item("gToFY") = cboToFY.SelectedValue.ToString
                     NewRow.Item("gOption") = ""
                     For i As Integer = 0 To UBound(_HoldReturnValues)
-                        If _HoldReturnValues(i).District = (CType(r.Item("No"), String)).PadLeft(3, "0") Then
+                        If _HoldReturnValues(i).District = CType(r.Item("No"), String).PadLeft(3, "0") Then
                             NewRow.Item("gFromCodes") = _HoldReturnValues(i).FromCodes
                             NewRow.Item("gToCodes") = _HoldReturnValues(i).ToCodes
                             NewRow.Item("gOverlapping") = _HoldReturnValues(i).Overlapping
