@@ -10,7 +10,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
     Private _SSManager As TELTANORStatusStripManager
     Private _OptionCol As New DataGridViewComboBoxColumn
     Private _LookupCol As New DataGridViewButtonColumn
-    Private _Lookup2Col As New DataGridViewButtonColumn
+    Private _LookupAllCol As New DataGridViewButtonColumn
 
     Private _MySocket As TELTANORSystem.TELTANORNetBase.TELTANORSocketProxy
     Private _DBErrorMessage As String = ""
@@ -20,7 +20,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
     ''' <summary>
     ''' Holds the code counts the server returns for one district.
     ''' </summary>
-    Private Class PostionControlInfo
+    Private Class PayrollCodeInfo
         Public District As String
         Public FromCodes As Integer
         Public ToCodes As Integer
@@ -46,7 +46,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             Overlapping = CType(Mid(HoldRec, 12, 4), Integer)
         End Sub
     End Class
-    Private _HoldReturnValues() As PostionControlInfo
+    Private _HoldReturnValues() As PayrollCodeInfo
 
 
     ''' <summary>
@@ -159,9 +159,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             Dim LoadRec As New BonusCodeSaveBuffer
             Dim LastDist As Integer = -1
             With LoadRec
-                Dim RowCount As Integer = 0
                 For Each row As DataRow In _GridData_DataTable.Rows
-                    RowCount = RowCount + 1
                     Dim TestValue As String = ""
                     Try
                         TestValue = row.Item("gOption").ToString.Trim
@@ -376,16 +374,16 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             Dim Column As Integer = grdMain.GetCurrentColumn
             If Column = COption Then
                 Try
-                    Dim ac As DataGridViewComboBoxEditingControl = e.Control
+                    Dim combo As DataGridViewComboBoxEditingControl = e.Control
                     Dim i As Integer = 0
                     Try
                         i = CType(grdMain.GetCellValue(CFromCodes, grdMain.GetCurrentRow), Integer)
                     Catch ex As Exception
                     End Try
                     If i > 0 Then
-                        ac.DataSource = _dtAllOptions
+                        combo.DataSource = _dtAllOptions
                     Else
-                        ac.DataSource = _dtOneOption
+                        combo.DataSource = _dtOneOption
                     End If
                 Catch ex As Exception
 
@@ -400,7 +398,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             ' Column 8 is the "Duplicates" lookup and column 9 the "All" lookup, matching CLookup
             ' and CLookupAll. Dragging columns changes only DisplayIndex, so these indexes hold
             ' even though column reordering is allowed.
-            If grdMain.ColIndex = grdMain.Columns(8).Index Then
+            If grdMain.ColIndex = grdMain.Columns(CLookup).Index Then
                 Try
                     If Me.Cursor = Cursors.WaitCursor Then Return
                     Me.Cursor = Cursors.WaitCursor
@@ -411,7 +409,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
                     Me.Cursor = Cursors.Default
                 End Try
             End If
-            If grdMain.ColIndex = grdMain.Columns(9).Index Then
+            If grdMain.ColIndex = grdMain.Columns(CLookupAll).Index Then
                 Try
                     If Me.Cursor = Cursors.WaitCursor Then Return
                     Me.Cursor = Cursors.WaitCursor
@@ -426,7 +424,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
         End If
     End Sub
     Private Sub grdMain_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles grdMain.MouseClick
-        If grdMain.ColIndex = grdMain.Columns(8).Index Then
+        If grdMain.ColIndex = grdMain.Columns(CLookup).Index Then
             Try
                 If Me.Cursor = Cursors.WaitCursor Then Return
                 Me.Cursor = Cursors.WaitCursor
@@ -437,7 +435,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
                 Me.Cursor = Cursors.Default
             End Try
         End If
-        If grdMain.ColIndex = grdMain.Columns(9).Index Then
+        If grdMain.ColIndex = grdMain.Columns(CLookupAll).Index Then
             Try
                 If Me.Cursor = Cursors.WaitCursor Then Return
                 Me.Cursor = Cursors.WaitCursor
@@ -463,12 +461,12 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             ' not disturb the enumeration. Rows with no from-year codes keep their current option.
             Dim row() As DataRow = _GridData_DataTable.Select("TRUE", "", DataViewRowState.CurrentRows)
             For Each r As DataRow In row
-                Dim Col As Integer = 0
+                Dim FromCodes As Integer = 0
                 Try
-                    Col = CType(r.Item("gFromCodes"), Integer)
+                    FromCodes = CType(r.Item("gFromCodes"), Integer)
                 Catch ex As Exception
                 End Try
-                If Col > 0 Then
+                If FromCodes > 0 Then
                     r.Item("gOption") = "M"
                 End If
             Next
@@ -486,13 +484,13 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             DataTableForceChangedRowsToUpdate(_GridData_DataTable)
             Dim row() As DataRow = _GridData_DataTable.Select("TRUE", "", DataViewRowState.CurrentRows)
             For Each r As DataRow In row
-                Dim Col As Integer = 0
+                Dim FromCodes As Integer = 0
                 Try
-                    Col = CType(r.Item("gFromCodes"), Integer)
+                    FromCodes = CType(r.Item("gFromCodes"), Integer)
                 Catch ex As Exception
                 End Try
                 ' Same rule as Merge All: only rows with from-year codes get "O".
-                If Col > 0 Then
+                If FromCodes > 0 Then
                     r.Item("gOption") = "O"
                 End If
             Next
@@ -510,13 +508,13 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             DataTableForceChangedRowsToUpdate(_GridData_DataTable)
             Dim row() As DataRow = _GridData_DataTable.Select("TRUE", "", DataViewRowState.CurrentRows)
             For Each r As DataRow In row
-                Dim Col As Integer = 0
+                Dim FromCodes As Integer = 0
                 Try
-                    Col = CType(r.Item("gFromCodes"), Integer)
+                    FromCodes = CType(r.Item("gFromCodes"), Integer)
                 Catch ex As Exception
                 End Try
                 ' Same rule as Merge All: only rows with from-year codes get "R".
-                If Col > 0 Then
+                If FromCodes > 0 Then
                     r.Item("gOption") = "R"
                 End If
             Next
@@ -643,22 +641,22 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             If Not _DBErrorSuccess Then Return
 
             'current district must be between those values
-            For Each PostionData As PostionControlInfo In _HoldReturnValues
-                Dim sDistName As String = _DistrictRecord.Item(PostionData.District)
+            For Each CodeInfo As PayrollCodeInfo In _HoldReturnValues
+                Dim sDistName As String = _DistrictRecord.Item(CodeInfo.District)
                 sDistName = sDistName.Replace("'", "''")
                 Dim TempWhere As String = "gDistrict = '" & sDistName & "'"
                 Dim DistDuplicates As Integer = (New DataView(_GridData_DataTable, TempWhere, "gDistrict", DataViewRowState.CurrentRows)).Count
-                If DistDuplicates = 0 AndAlso _DistrictRecord.HasDistrictAccess(PostionData.District) Then
+                If DistDuplicates = 0 AndAlso _DistrictRecord.HasDistrictAccess(CodeInfo.District) Then
                     Dim NewRow = _GridData_DataTable.NewRow()
-                    NewRow.Item("gDistrict") = _DistrictRecord.Item(PostionData.District)
+                    NewRow.Item("gDistrict") = _DistrictRecord.Item(CodeInfo.District)
                     'get data saved as range district
-                    NewRow.Item("gNo") = PostionData.District.PadLeft(3, "0")
+                    NewRow.Item("gNo") = CodeInfo.District.PadLeft(3, "0")
                     NewRow.Item("gFromFY") = cboFromFY.SelectedValue.ToString
                     NewRow.Item("gToFY") = cboToFY.SelectedValue.ToString
                     NewRow.Item("gOption") = ""
-                    NewRow.Item("gFromCodes") = PostionData.FromCodes
-                    NewRow.Item("gToCodes") = PostionData.ToCodes
-                    NewRow.Item("gOverlapping") = PostionData.Overlapping
+                    NewRow.Item("gFromCodes") = CodeInfo.FromCodes
+                    NewRow.Item("gToCodes") = CodeInfo.ToCodes
+                    NewRow.Item("gOverlapping") = CodeInfo.Overlapping
                     NewRow.Item("gLookup") = "Duplicates"
                     NewRow.Item("gLookupAll") = "All"
                     _GridData_DataTable.Rows.Add(NewRow)
@@ -727,12 +725,12 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
 
                     'get data to be used for processing
                     NewRow.Item("gDistrict") = _DistrictRecord.Item(CType(r.Item("No"), String))
-                    NewRow.Item("gNo") = (CType(r.Item("No"), String)).PadLeft(3, "0")
+                    NewRow.Item("gNo") = CType(r.Item("No"), String).PadLeft(3, "0")
                     NewRow.Item("gFromFY") = cboFromFY.SelectedValue.ToString
                     NewRow.Item("gToFY") = cboToFY.SelectedValue.ToString
                     NewRow.Item("gOption") = ""
                     For i As Integer = 0 To UBound(_HoldReturnValues)
-                        If _HoldReturnValues(i).District = (CType(r.Item("No"), String)).PadLeft(3, "0") Then
+                        If _HoldReturnValues(i).District = CType(r.Item("No"), String).PadLeft(3, "0") Then
                             NewRow.Item("gFromCodes") = _HoldReturnValues(i).FromCodes
                             NewRow.Item("gToCodes") = _HoldReturnValues(i).ToCodes
                             NewRow.Item("gOverlapping") = _HoldReturnValues(i).Overlapping
@@ -811,7 +809,6 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             If Me.Cursor = Cursors.WaitCursor Then Return
             Me.Cursor = Cursors.WaitCursor
 
-            Dim width As Integer = Me.Width()
             CloseForm(Me)
         Catch ex As Exception
         Finally
@@ -859,19 +856,19 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
 
 
             If _DBErrorSuccess Then
-                For Each PostionData As PostionControlInfo In _HoldReturnValues
+                For Each CodeInfo As PayrollCodeInfo In _HoldReturnValues
                     ' Districts without access are dropped here even if they were in the grid
                     ' before.
-                    If _DistrictRecord.HasDistrictAccess(PostionData.District) Then
+                    If _DistrictRecord.HasDistrictAccess(CodeInfo.District) Then
                         Dim NewRow = _GridData_DataTable.NewRow()
-                        NewRow.Item("gDistrict") = _DistrictRecord.Item(PostionData.District)
-                        NewRow.Item("gNo") = PostionData.District.PadLeft(3, "0")
+                        NewRow.Item("gDistrict") = _DistrictRecord.Item(CodeInfo.District)
+                        NewRow.Item("gNo") = CodeInfo.District.PadLeft(3, "0")
                         NewRow.Item("gFromFY") = cboFromFY.SelectedValue.ToString
                         NewRow.Item("gToFY") = cboToFY.SelectedValue.ToString
                         NewRow.Item("gOption") = ""
-                        NewRow.Item("gFromCodes") = PostionData.FromCodes
-                        NewRow.Item("gToCodes") = PostionData.ToCodes
-                        NewRow.Item("gOverlapping") = PostionData.Overlapping
+                        NewRow.Item("gFromCodes") = CodeInfo.FromCodes
+                        NewRow.Item("gToCodes") = CodeInfo.ToCodes
+                        NewRow.Item("gOverlapping") = CodeInfo.Overlapping
                         NewRow.Item("gLookup") = "Duplicates"
                         NewRow.Item("gLookupAll") = "All"
                         _GridData_DataTable.Rows.Add(NewRow)
@@ -893,17 +890,17 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
         Try
             Dim Dist As String = ""
             Try
-                Dist = CType(grdMain.GetCellValue(CNo, grdMain.GetCurrentRow), String).ToString
+                Dist = grdMain.GetCellValue(CNo, grdMain.GetCurrentRow).ToString
             Catch ex As Exception
             End Try
             Dim FromFY As String = ""
             Try
-                FromFY = CType(grdMain.GetCellValue(CFromFY, grdMain.GetCurrentRow), String).ToString
+                FromFY = grdMain.GetCellValue(CFromFY, grdMain.GetCurrentRow).ToString
             Catch ex As Exception
             End Try
             Dim ToFY As String = ""
             Try
-                ToFY = CType(grdMain.GetCellValue(CToFY, grdMain.GetCurrentRow), String).ToString
+                ToFY = grdMain.GetCellValue(CToFY, grdMain.GetCurrentRow).ToString
             Catch ex As Exception
             End Try
 
@@ -1309,7 +1306,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
             .Columns("Lookup").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
             .Columns("Lookup").DataPropertyName = "gLookup"
 
-            .Columns.Add(_Lookup2Col)
+            .Columns.Add(_LookupAllCol)
             .Columns(CLookupAll).Name = "LookupAll"
             .Columns(CLookupAll).HeaderText = "Lookup"
             .Columns("LookupAll").Width = 100
@@ -1379,7 +1376,6 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
         ' Replies for other commands arrive through the same notification, so only command 08
         ' option 01 is handled here.
         If MH.strCmd = "08" And MH.strOption = "01" Then
-            Dim Rec_Size As Integer = CType(MH.strRec_Size, Integer)
             Dim Num_Recs As Integer = CType(MH.strNum_Recs, Integer)
             Select Case MH.strStatus
                 ' Status "01" starts a new result. The record index goes back to -1 and the old
@@ -1405,7 +1401,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
                             Do While LocationPointer < strInfo.Length
                                 _NumOfRecsReturned += 1
                                 ReDim Preserve _HoldReturnValues(_NumOfRecsReturned)
-                                _HoldReturnValues(_NumOfRecsReturned) = New PostionControlInfo()
+                                _HoldReturnValues(_NumOfRecsReturned) = New PayrollCodeInfo()
                                 _HoldReturnValues(_NumOfRecsReturned).FromString(Mid(strInfo, LocationPointer, RecLength))
                                 LocationPointer = LocationPointer + RecLength
                             Loop
@@ -1474,7 +1470,6 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
 
         ' Filters on option 03 so lookup replies are never parsed as save results.
         If MH.strCmd = "08" And MH.strOption = "03" Then
-            Dim Rec_Size As Integer = CType(MH.strRec_Size, Integer)
             Dim Num_Recs As Integer = CType(MH.strNum_Recs, Integer)
             Select Case MH.strStatus
                 ' Same status sequence as the lookup: "01" resets, "02" appends 117-character

@@ -578,8 +578,8 @@ Public Class frmBCCOPYDetail
             .RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
 
             .Columns.Add(_FYFromCol)
-            .Columns(0).Name = "FromYear"
-            .Columns(0).HeaderText = "FY " & _FromFY
+            .Columns(CFYFrom).Name = "FromYear"
+            .Columns(CFYFrom).HeaderText = "FY " & _FromFY
             .Columns("FromYear").Width = 70
             .Columns("FromYear").ReadOnly = False
             .Columns("FromYear").Visible = True
@@ -588,8 +588,8 @@ Public Class frmBCCOPYDetail
             .Columns("FromYear").DataPropertyName = "FromYear"
 
             .Columns.Add(_FYToCol)
-            .Columns(1).Name = "ToYear"
-            .Columns(1).HeaderText = "FY " & _ToFY
+            .Columns(CFYTo).Name = "ToYear"
+            .Columns(CFYTo).HeaderText = "FY " & _ToFY
             .Columns("ToYear").Width = 70
             .Columns("ToYear").ReadOnly = False
             .Columns("ToYear").Visible = True
@@ -908,15 +908,14 @@ Public Class frmBCCOPYDetail
             _MySocket = _MySocketProxy
 
             _MySocket.TaskInfo = New ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-            Dim cmdInfo As New ServerCommandInfo(_MySocket.TaskInfo,
-                                                 "08",
-                                                 "02",
-                                                 "00",
-                                                 "N",
-                                                 SendString)
 
             With _MySocket
-                .CommandInfo = cmdInfo
+                .CommandInfo = New ServerCommandInfo(.TaskInfo,
+                                                     "08",
+                                                     "02",
+                                                     "00",
+                                                     "N",
+                                                     SendString)
                 .SendCommand(.TaskInfo, .CommandInfo)
             End With
         Catch ex As Exception
@@ -968,18 +967,18 @@ Public Class frmBCCOPYDetail
         ' GetBonusCodeInfo. Any other reply leaves _IsProcessing set, so the wait loop keeps
         ' running until the right reply or a timeout arrives.
         If MH.strCmd = "08" And MH.strOption = "02" Then
-            Dim temp() As String = _SCB.Records
+            Dim Records() As String = _SCB.Records
             ' An empty first slot means the server returned no records. The flag is cleared so the
             ' wait ends, and _DBErrorSuccess stays False, so the call reports failure and the grid
             ' stays empty. A failure reply keeps the server's text as the error message.
-            If temp(LBound(temp)) Is Nothing Then
+            If Records(LBound(Records)) Is Nothing Then
                 'No records were returned
                 If MH.strStatus <> "03" Then _DBErrorMessage = strInfo
                 _IsProcessing = False
                 Exit Sub
             Else
                 ' The records are split by the record size given in the reply header.
-                Dim PassedRecords() As String = SplitRecords(temp, MH.strRec_Size)
+                Dim PassedRecords() As String = SplitRecords(Records, MH.strRec_Size)
                 'Process the records
                 Try
                     Select Case MH.strStatus

@@ -109,7 +109,7 @@ Public Class frmPBCOPY
         End Function
     End Class
 
-    Private Class PostionControlInfo
+    Private Class PositionControlInfo
         Public District As String = ""
         Public FromCodes As Integer = 0
         Public ToCodes As Integer = 0
@@ -167,13 +167,13 @@ Public Class frmPBCOPY
 
     Private _OptionCol As New System.Windows.Forms.DataGridViewComboBoxColumn()
     Private _LookupCol As New System.Windows.Forms.DataGridViewButtonColumn()
-    Private _Lookup2Col As New System.Windows.Forms.DataGridViewButtonColumn()
+    Private _LookupAllCol As New System.Windows.Forms.DataGridViewButtonColumn()
 
     Private _MySocket As TELTANORNetBase.TELTANORSocketProxy
     Private _DBErrorMessage As String = ""
     Private _DBErrorSuccess As Boolean = True
     Private _NumOfRecsReturned As Integer = -1
-    Private _HoldReturnValues() As PostionControlInfo
+    Private _HoldReturnValues() As PositionControlInfo
     Private _HoldSaveInfo() As SaveInformation
     Private _ScreenTitle As String = ""
 
@@ -283,9 +283,7 @@ Public Class frmPBCOPY
             Dim DistIdx As Integer = -1
 
             With dtb
-                Dim i As Integer = 0
                 For Each Row As DataRow In _GridData_DataTable.Rows
-                    i += 1
                     Dim Option1 As String = ""
                     ' A row whose option cannot be read, such as one marked Deleted, is treated as
                     ' having no option and is skipped.
@@ -298,8 +296,8 @@ Public Class frmPBCOPY
                         DistIdx += 1
                         ' Both years come from the combos, which are locked while rows exist, so
                         ' they match the years used to load the counts.
-                        .FromFY = CStr(cboFromFY.SelectedValue.ToString)
-                        .ToFY = CStr(cboToFY.SelectedValue.ToString)
+                        .FromFY = cboFromFY.SelectedValue.ToString
+                        .ToFY = cboToFY.SelectedValue.ToString
                         ReDim Preserve .Districts(DistIdx)
                         .Districts(DistIdx) = New BonusCodeSaveBuffer.DistrictData
                         With .Districts(DistIdx)
@@ -632,13 +630,13 @@ Public Class frmPBCOPY
 
             If CurrCol = COption Then
                 Try
-                    Dim dr As DataGridViewComboBoxEditingControl = CType(e.Control, DataGridViewComboBoxEditingControl)
+                    Dim combo As DataGridViewComboBoxEditingControl = CType(e.Control, DataGridViewComboBoxEditingControl)
                     Dim iAllOptions As Integer = 0
 
                     Try
                         ' Cell 3 is the from-year count column (CFromCodes). A blank or
                         ' non-numeric count counts as 0.
-                        iAllOptions = CInt(grdMain.GetCellValue(3, grdMain.GetCurrentRow))
+                        iAllOptions = CInt(grdMain.GetCellValue(CFromCodes, grdMain.GetCurrentRow))
                     Catch ex As Exception
 
                     End Try
@@ -647,9 +645,9 @@ Public Class frmPBCOPY
                     ' codes gets every copy option. A district with none gets only "No copy",
                     ' matching the bulk buttons, which skip rows whose count is 0.
                     If iAllOptions > 0 Then
-                        dr.DataSource = _dtAllOptions
+                        combo.DataSource = _dtAllOptions
                     Else
-                        dr.DataSource = _dtOneOption
+                        combo.DataSource = _dtOneOption
                     End If
                 Catch ex As Exception
 
@@ -894,9 +892,9 @@ Public Class frmPBCOPY
             If Me.Cursor = Cursors.WaitCursor Then Exit Sub
             Me.Cursor = Cursors.WaitCursor
 
-            Dim Districtcode As String = EntryPoint._DistrictRecord(cboDistrict.SelectedValue.ToString)
+            Dim DistrictName As String = EntryPoint._DistrictRecord(cboDistrict.SelectedValue.ToString)
             For Each Row As DataRow In _GridData_DataTable.Rows
-                If Row.Item("gDistrict").ToString = Districtcode Then
+                If Row.Item("gDistrict").ToString = DistrictName Then
                     ' Exit For right after Delete is needed. A row still in the Added state is
                     ' removed from Rows at once, and continuing the For Each over a changed
                     ' collection would throw.
@@ -1119,7 +1117,6 @@ Public Class frmPBCOPY
         Try
             If Me.Cursor = Cursors.WaitCursor Then Exit Sub
             Me.Cursor = Cursors.WaitCursor
-            Dim formwidth As Integer = Me.Width
             Me.CloseForm(Me)
 
             Return
@@ -1197,25 +1194,25 @@ Public Class frmPBCOPY
 
     Private Sub LaunchLookup(Overlapping As Boolean)
         Try
-            Dim selectdBonuscode As String = ""
+            Dim selectedDistrict As String = ""
             Try
                 ' Cells 1, 2 and 4 are the district number, from year and to year (CNo, CFromFY,
                 ' CToFY). A cell that cannot be read is passed as "".
-                selectdBonuscode = grdMain.GetCellValue(1, grdMain.GetCurrentRow()).ToString
+                selectedDistrict = grdMain.GetCellValue(CNo, grdMain.GetCurrentRow()).ToString
             Catch ex As Exception
             End Try
             Dim fromFY As String = ""
             Try
-                fromFY = grdMain.GetCellValue(2, grdMain.GetCurrentRow()).ToString
+                fromFY = grdMain.GetCellValue(CFromFY, grdMain.GetCurrentRow()).ToString
             Catch ex As Exception
             End Try
             Dim ToFY As String = ""
             Try
-                ToFY = grdMain.GetCellValue(4, grdMain.GetCurrentRow()).ToString
+                ToFY = grdMain.GetCellValue(CToFY, grdMain.GetCurrentRow()).ToString
             Catch ex As Exception
             End Try
 
-            Dim dtl As New frmPBCOPYDetail(_ScreenTitle, selectdBonuscode, fromFY, ToFY, Overlapping)
+            Dim dtl As New frmPBCOPYDetail(_ScreenTitle, selectedDistrict, fromFY, ToFY, Overlapping)
             dtl.ShowDialog(Me)
             dtl.Dispose()
 
@@ -1572,8 +1569,8 @@ Public Class frmPBCOPY
     Private Sub FormatMainGrid()
         With grdMain
             .AutoGenerateColumns = False
-            .GridFont = New Font("Courier New", 9, FontStyle.Regular, GraphicsUnit.Point, (0))
-            .HeaderFont = New Font("Courier New", 9, FontStyle.Regular, GraphicsUnit.Point, (0))
+            .GridFont = New Font("Courier New", 9, FontStyle.Regular, GraphicsUnit.Point, 0)
+            .HeaderFont = New Font("Courier New", 9, FontStyle.Regular, GraphicsUnit.Point, 0)
 
             .Editable = True
             .ReadOnly = False
@@ -1686,7 +1683,7 @@ Public Class frmPBCOPY
             .Columns("Lookup").DataPropertyName = "gLookup"
 
             'Lookup all column
-            .Columns.Add(_Lookup2Col)
+            .Columns.Add(_LookupAllCol)
             .Columns(CLookupAll).Name = "LookupAll"
             .Columns(CLookupAll).HeaderText = "Lookup"
             .Columns("LookupAll").Width = 100
@@ -1730,9 +1727,8 @@ Public Class frmPBCOPY
         Try
             _MySocket = EntryPoint._MySocketProxy
             _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-            Dim CommandInfo As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "01", "00", "N", sTranString)
             With _MySocket
-                .CommandInfo = CommandInfo
+                .CommandInfo = New TELTANORDataStructures.ServerCommandInfo(.TaskInfo, "07", "01", "00", "N", sTranString)
                 .SendCommand(.TaskInfo, .CommandInfo)
             End With
         Catch ex As Exception
@@ -1768,10 +1764,8 @@ Public Class frmPBCOPY
         ' The callback object is shared, so this only acts on replies to command 07 option 01;
         ' option 03 replies belong to the save.
         If MH.strCmd = "07" And MH.strOption = "01" Then
-            Dim intRecSizeReceived As Integer = CInt(MH.strRec_Size)
             Dim intNumberRecsReceived As Integer = CInt(MH.strNum_Recs)
-            Dim strFunctionStatus As String = MH.strStatus
-            Select Case strFunctionStatus
+            Select Case MH.strStatus
                 Case "01"
                     'Begin a block of records
 
@@ -1807,7 +1801,7 @@ Public Class frmPBCOPY
                                 _NumOfRecsReturned += 1
 
                                 ReDim Preserve _HoldReturnValues(_NumOfRecsReturned)
-                                _HoldReturnValues(_NumOfRecsReturned) = New PostionControlInfo
+                                _HoldReturnValues(_NumOfRecsReturned) = New PositionControlInfo
                                 _HoldReturnValues(_NumOfRecsReturned).FromString(Mid(strInfo, BeginIdx, DataLen))
                                 BeginIdx += DataLen
                             End While
@@ -1867,9 +1861,8 @@ Public Class frmPBCOPY
         Try
             _MySocket = EntryPoint._MySocketProxy
             _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-            Dim CommandInfo As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "03", "00", "N", sTranString)
             With _MySocket
-                .CommandInfo = CommandInfo
+                .CommandInfo = New TELTANORDataStructures.ServerCommandInfo(.TaskInfo, "07", "03", "00", "N", sTranString)
                 .SendCommand(.TaskInfo, .CommandInfo)
             End With
         Catch ex As Exception
@@ -1901,10 +1894,8 @@ Public Class frmPBCOPY
 
         ' Only replies to command 07 option 03, the save request, are taken here.
         If MH.strCmd = "07" And MH.strOption = "03" Then
-            Dim intRecSizeReceived As Integer = CInt(MH.strRec_Size)
             Dim intNumberRecsReceived As Integer = CInt(MH.strNum_Recs)
-            Dim strFunctionStatus As String = MH.strStatus
-            Select Case strFunctionStatus
+            Select Case MH.strStatus
                 Case "01"
                     'Begin a block of records
 

@@ -1050,18 +1050,18 @@ Public Class frmPBCOPYDetail
     ''' </summary>
     Private Sub SetupIcons()
         mnuReturnMain.ToolTipText = "Close [F12]"
-        mnuReturnMain.Image = CType(GetTELTANORIcon("icoEXITS24").ToBitmap, Image)
+        mnuReturnMain.Image = GetTELTANORIcon("icoEXITS24").ToBitmap
         mnuPrint.ToolTipText = "Print this Form [F11]"
-        mnuPrint.Image = CType(GetTELTANORIcon("icoPRINTSCREEN24").ToBitmap, Image)
-        mnuGridOutput.Image = CType(GetTELTANORIcon("icoTABLE24").ToBitmap, Image)
+        mnuPrint.Image = GetTELTANORIcon("icoPRINTSCREEN24").ToBitmap
+        mnuGridOutput.Image = GetTELTANORIcon("icoTABLE24").ToBitmap
         tsbReturnMain.ToolTipText = "Close [F12]"
-        tsbReturnMain.Image = CType(GetTELTANORIcon("icoEXITS24").ToBitmap, Image)
+        tsbReturnMain.Image = GetTELTANORIcon("icoEXITS24").ToBitmap
         tsbPrintScreen.ToolTipText = "Print this Form [F11]"
-        tsbPrintScreen.Image = CType(GetTELTANORIcon("icoPRINTSCREEN24").ToBitmap, Image)
+        tsbPrintScreen.Image = GetTELTANORIcon("icoPRINTSCREEN24").ToBitmap
         tsbGridOutput.ToolTipText = "Grid Output [Shift + F11]"
-        tsbGridOutput.Image = CType(GetTELTANORIcon("icoTABLE24").ToBitmap, Image)
+        tsbGridOutput.Image = GetTELTANORIcon("icoTABLE24").ToBitmap
 
-        Me.Icon = (GetTELTANORIcon("icoQSSCHARTOFACCOUNTS24"))
+        Me.Icon = GetTELTANORIcon("icoQSSCHARTOFACCOUNTS24")
     End Sub
 
     ''' <summary>
@@ -1128,10 +1128,9 @@ Public Class frmPBCOPYDetail
         Try
             _MySocket = EntryPoint._MySocketProxy
             _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("QPERSONNEL", "HRUTL", "GENERAL")
-            Dim MyCommand As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "07", "02", "00", "N", strInfo)
 
             With _MySocket
-                .CommandInfo = MyCommand
+                .CommandInfo = New TELTANORDataStructures.ServerCommandInfo(.TaskInfo, "07", "02", "00", "N", strInfo)
                 .SendCommand(.TaskInfo, .CommandInfo)
             End With
         Catch ex As Exception
@@ -1780,10 +1779,9 @@ Public Class frmPBCOPYDetail
         Try
             _MySocket = EntryPoint._MySocketProxy
             _MySocket.TaskInfo = New TELTANORDataStructures.ServerTaskInfo("HRE", "HRMFMNT", "GENERAL")
-            Dim MyCommand As New TELTANORDataStructures.ServerCommandInfo(_MySocket.TaskInfo, "15", "01", "00", "N", "PB  001")
 
             With _MySocket
-                .CommandInfo = MyCommand
+                .CommandInfo = New TELTANORDataStructures.ServerCommandInfo(.TaskInfo, "15", "01", "00", "N", "PB  001")
                 .SendCommand(.TaskInfo, .CommandInfo)
             End With
         Catch ex As Exception
