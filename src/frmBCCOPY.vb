@@ -109,7 +109,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
         InitializeComponent()
         _ScreenTitle = referenceNode.Text
         ' Add any initialization after the InitializeComponent() call.
-        PeformStartupChores()
+        PerformStartupChores()
         EnableDisableFields()
     End Sub
 
@@ -123,7 +123,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        PeformStartupChores()
+        PerformStartupChores()
         EnableDisableFields()
     End Sub
 
@@ -979,7 +979,7 @@ Public Class frmBCCOPY : Inherits VirtualDataForm
     End Function
 
 #Region "data"
-    Private Sub PeformStartupChores()
+    Private Sub PerformStartupChores()
         'Toolbar Icons
         SetupToolbarAndMenus()
 

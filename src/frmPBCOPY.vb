@@ -219,7 +219,7 @@ Public Class frmPBCOPY
         ' which is what the message boxes and caption then use.
         _ScreenTitle = referenceNode.Text()
         'Add any initialization after the InitializeComponent() call.
-        Me.PeformStartupChores()
+        Me.PerformStartupChores()
 
         EnableDisableFields()
     End Sub
@@ -239,7 +239,7 @@ Public Class frmPBCOPY
         Me.InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call.
-        Me.PeformStartupChores()
+        Me.PerformStartupChores()
 
         EnableDisableFields()
     End Sub
@@ -1302,7 +1302,7 @@ Public Class frmPBCOPY
     ''' This subroutine perform the basic startup chores.
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub PeformStartupChores()
+    Private Sub PerformStartupChores()
 
         Me.SetupToolbarAndMenus()
         _SSManager = New TELTANORStatusStripManager(Me)
