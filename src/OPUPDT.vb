@@ -416,7 +416,7 @@ Imports TELTANORSystem.Databases.PERPAY
 
                     ' One structure is reused for every record. The table stores ToString results,
                     ' so the entries are not tied to it.
-                    Dim bigpackage As New OPUPDTData("dummy")
+                    Dim optData As New OPUPDTData("dummy")
 
 
                     For iterator As Integer = LBound(incomingTable) To UBound(incomingTable)
@@ -426,9 +426,9 @@ Imports TELTANORSystem.Databases.PERPAY
                             System.Windows.Forms.Application.DoEvents()
                             Try
                                 ' When FromString throws, OPUPDTRec keeps the record from the
-                                ' previous pass (or the one built at 372), so its key repeats and
+                                ' previous pass (or the new one optData starts with), so its key repeats and
                                 ' the Add below throws and is skipped.
-                                bigpackage.OPUPDTRec = bigpackage.OPUPDTRec.FromString(incomingTable(iterator), _MySocketProxy.ServerDataType)
+                                optData.OPUPDTRec = optData.OPUPDTRec.FromString(incomingTable(iterator), _MySocketProxy.ServerDataType)
                             Catch
                             End Try
 
@@ -439,8 +439,8 @@ Imports TELTANORSystem.Databases.PERPAY
                             ' "V01234").
                             Dim KeepRecord = True
                             Try
-                                If bigpackage.OPUPDTRec.DiNo.ToString = "00" Then
-                                    If Mid(bigpackage.OPUPDTRec.ProgName.ToString, 1, 2) = "W2" Then
+                                If optData.OPUPDTRec.DiNo.ToString = "00" Then
+                                    If Mid(optData.OPUPDTRec.ProgName.ToString, 1, 2) = "W2" Then
                                         KeepRecord = False
                                     End If
                                 End If
@@ -448,19 +448,19 @@ Imports TELTANORSystem.Databases.PERPAY
 
                             End Try
                             Try
-                                If Mid(bigpackage.OPUPDTRec.ProgName.ToString, 3, 4) = "PCTL" Then
+                                If Mid(optData.OPUPDTRec.ProgName.ToString, 3, 4) = "PCTL" Then
                                     KeepRecord = False
                                 End If
                             Catch e As Exception
 
                             End Try
                             Try
-                                If bigpackage.OPUPDTRec.DiNo.ToString = "00" Then
-                                    If Mid(bigpackage.OPUPDTRec.ProgName.ToString, 1, 2) = "V0" Then
-                                        If IsNumeric(Mid(bigpackage.OPUPDTRec.ProgName.ToString, 3, 1)) Then
-                                            If IsNumeric(Mid(bigpackage.OPUPDTRec.ProgName.ToString, 4, 1)) Then
-                                                If IsNumeric(Mid(bigpackage.OPUPDTRec.ProgName.ToString, 5, 1)) Then
-                                                    If IsNumeric(Mid(bigpackage.OPUPDTRec.ProgName.ToString, 6, 1)) Then
+                                If optData.OPUPDTRec.DiNo.ToString = "00" Then
+                                    If Mid(optData.OPUPDTRec.ProgName.ToString, 1, 2) = "V0" Then
+                                        If IsNumeric(Mid(optData.OPUPDTRec.ProgName.ToString, 3, 1)) Then
+                                            If IsNumeric(Mid(optData.OPUPDTRec.ProgName.ToString, 4, 1)) Then
+                                                If IsNumeric(Mid(optData.OPUPDTRec.ProgName.ToString, 5, 1)) Then
+                                                    If IsNumeric(Mid(optData.OPUPDTRec.ProgName.ToString, 6, 1)) Then
                                                         KeepRecord = False
                                                     End If
                                                 End If
@@ -478,7 +478,7 @@ Imports TELTANORSystem.Databases.PERPAY
                                     ' The key is DiNo followed by ProgName and the value is the
                                     ' ParmData text. Hashtable.Add throws on a duplicate key,
                                     ' which is caught, so the first record with a given key wins.
-                                    _AllRecords_Hash.Add(bigpackage.OPUPDTRec.DiNo.ToString + bigpackage.OPUPDTRec.ProgName.ToString, bigpackage.OPUPDTRec.ParmData.ToString)
+                                    _AllRecords_Hash.Add(optData.OPUPDTRec.DiNo.ToString + optData.OPUPDTRec.ProgName.ToString, optData.OPUPDTRec.ParmData.ToString)
                                 End If
                             Catch
 

@@ -1172,7 +1172,7 @@ Public Class frmPBCOPYDetail
     ''' </summary>
     Private Sub ProcessGetBonusCodeInfo(ByVal sender As System.Object, ByRef MH As TELTANORSocketProxy.MessageHeaderNET, ByVal strInfo As String, ByVal ServerReqStatus As TELTANORSocketProxy.ServerRequestStatus)
         ' The callback object is shared, so replies are matched to the command "07" and option
-        ' "02" sent at 1288. Any other reply is ignored and leaves the wait flag alone.
+        ' "02" that GetBonusCodeInfo sends. Any other reply is ignored and leaves the wait flag alone.
         If MH.strCmd = "07" And MH.strOption = "02" Then
 
             '*** Get the rows from the call back buffer
@@ -1873,7 +1873,7 @@ Public Class frmPBCOPYDetail
     ''' Parses the business rule reply into _BusinessRules and then clears the shared wait flag.
     ''' </summary>
     Private Sub ProcessCallForBusinessRules(ByVal sender As System.Object, ByRef MH As TELTANORSocketProxy.MessageHeaderNET, ByVal strInfo As String, ByVal ServerReqStatus As TELTANORSocketProxy.ServerRequestStatus)
-        ' Only replies to command "15", option "01" (sent at 1876) are handled here.
+        ' Only replies to command "15", option "01" (sent by CallForBusinessRules) are handled here.
         If MH.strCmd = "15" And MH.strOption = "01" Then
 
             '*** Get the rows from the call back buffer
